@@ -1,0 +1,8 @@
+Imports System.Text.Json
+
+''' <summary>
+''' Empty code half; its controls are declared in the designer partial.
+''' </summary>
+Public Class frmReturnJob
+
+End Class
