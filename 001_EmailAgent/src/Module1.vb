@@ -32,4 +32,19 @@ Module Module1
     ''' The shown code only appends to this, with " - " between entries from every message.
     ''' </summary>
     Public ErrorText As String
+
+    Public Sub Main()
+        LoadSettings()
+        Application.Run(New frmPollForEMail)
+    End Sub
+
+    ''' <summary>
+    ''' Fills the module values from the exe's appSettings, each key naming its variable.
+    ''' </summary>
+    Public Sub LoadSettings()
+        For Each key In ConfigurationManager.AppSettings.AllKeys
+            Dim field = GetType(Module1).GetField(key)
+            If field IsNot Nothing Then field.SetValue(Nothing, ConfigurationManager.AppSettings(key))
+        Next
+    End Sub
 End Module

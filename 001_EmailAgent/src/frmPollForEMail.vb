@@ -92,7 +92,7 @@ StopAgent:
     ''' Send an email to the client and attach the MP3 file as a attachment
     ''' </summary>
 
-    Public Async Sub SendClientReturnEmail(ToAdd As Generic.List(Of String), CCAdd As Generic.List(Of String), Subject As String, body As String, AttachmentList As Generic.List(Of String))
+    Public Async Function SendClientReturnEmail(ToAdd As Generic.List(Of String), CCAdd As Generic.List(Of String), Subject As String, body As String, AttachmentList As Generic.List(Of String)) As Task
         Dim newmail As Microsoft.Office.Interop.Outlook.Application
         Dim v As Integer
         ' Each To address gets its own message with the same CC, body and attachments.
@@ -123,7 +123,7 @@ StopAgent:
             msg.Send()
             Me.Text = "Complete"
         Next v
-    End Sub
+    End Function
     ''' <summary>
     ''' Read the line from the text file
     ''' </summary>
@@ -141,4 +141,104 @@ StopAgent:
         End Using
         Return line
     End Function
+
+    ''' <summary>
+    ''' The message's creation time as a stamp fit for a file name.
+    ''' </summary>
+    Function EmailText(created As Date) As String
+        Return created.ToString("yyyy-MM-dd HH-mm-ss")
+    End Function
+
+    ''' <summary>
+    ''' Writes the body to the text file; returns 1 when written and 0 when not.
+    ''' </summary>
+    Function CreateTextFile(filePath As String, body As String, stamp As String) As Integer
+        Try
+            System.IO.File.WriteAllText(filePath, body)
+            TextFileOriginal = filePath
+            Return 1
+        Catch ex As System.Exception
+            WriteToLogAsync("Could not create " & filePath & ": " & ex.Message, True)
+            Return 0
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Puts the labelled values of the body, Job Number first, one to a line ahead of the original
+    ''' text in TextFileOriginal, and hands that file's path back through text.
+    ''' </summary>
+    Function BreakApartMailBody(retval As Integer, body As String, stamp As String, ByRef text As String) As String
+        If retval <> 1 Then Return "Email of " & stamp & " has no text file to break apart"
+        Dim labels = {"Job Number", "Address", "No of Clients", "Sender", "Receiver"}
+        Dim values(labels.Length - 1) As String
+        For Each bodyLine In body.Split({vbCrLf, vbLf}, StringSplitOptions.None)
+            For i = 0 To labels.Length - 1
+                If values(i) Is Nothing AndAlso bodyLine.TrimStart().StartsWith(labels(i) & ":", StringComparison.OrdinalIgnoreCase) Then
+                    values(i) = bodyLine.Substring(bodyLine.IndexOf(":") + 1).Trim()
+                End If
+            Next
+        Next
+        System.IO.File.WriteAllText(TextFileOriginal, String.Join(Environment.NewLine, values) & Environment.NewLine & body)
+        text = TextFileOriginal
+        If String.IsNullOrEmpty(values(0)) Then Return "Email of " & stamp & " has no Job Number"
+        Return "Job " & values(0) & " written to " & TextFileOriginal
+    End Function
+
+    Sub GetFirstLineFrom(filePath As String)
+        JobNumber = ReadLineWithNumberFrom(filePath, 1)
+    End Sub
+
+    ''' <summary>
+    ''' Appends a time-stamped line to the agent's log in EmailSourceFolder.
+    ''' </summary>
+    Sub WriteToLogAsync(logLine As String, isError As Boolean)
+        System.IO.File.AppendAllText(Path.Combine(EmailSourceFolder, "EmailAgent.log"),
+            Date.Now.ToString("yyyy-MM-dd HH:mm:ss") & If(isError, " ERROR ", " ") & logLine & Environment.NewLine)
+    End Sub
+
+    ''' <summary>
+    ''' Sends each return e-mail that SydaNo queued as a text file in EmailSourceFolder (To, CC,
+    ''' Subject, Attachments and Body lines) and removes the file once it is sent.
+    ''' </summary>
+    Public Sub SendQueuedEmails()
+        For Each queued In Directory.GetFiles(EmailSourceFolder, "*.txt")
+            If Path.GetFileName(queued).StartsWith("Winscribe - ") Then Continue For
+            TextFileName = queued
+            ToAddress = ReadLineWithNumberFrom(TextFileName, 1).Substring(4)
+            CCAddress = ReadLineWithNumberFrom(TextFileName, 2).Substring(4)
+            SubjectText = ReadLineWithNumberFrom(TextFileName, 3).Substring(9)
+            AttachmentText = ReadLineWithNumberFrom(TextFileName, 4).Substring(13)
+            Dim allText = System.IO.File.ReadAllText(TextFileName)
+            BodyText = allText.Substring(allText.IndexOf("Body: ") + 6).TrimEnd()
+            ToRecipientList = ToAddress.Split({";"c}, StringSplitOptions.RemoveEmptyEntries).ToList()
+            CCRecipientList = New List(Of String) From {CCAddress}
+            Attachmentlist = AttachmentText.Split({"¬"c}, StringSplitOptions.RemoveEmptyEntries).ToList()
+            Dim send = SendClientReturnEmail(ToRecipientList, CCRecipientList, SubjectText, BodyText, Attachmentlist)
+            EmailFailed = send.IsFaulted
+            If EmailFailed Then
+                ErrorText = ErrorText + " - " + Path.GetFileName(TextFileName) + " not sent: " + send.Exception.InnerException.Message
+            Else
+                System.IO.File.Delete(TextFileName)
+                WriteToLogAsync("Sent " & SubjectText & " to " & ToAddress, False)
+            End If
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' One pass: import the notifications, send the queued return e-mails, show ErrorText.
+    ''' </summary>
+    Public Sub PollMailbox()
+        CheckForNewEmail()
+        SendQueuedEmails()
+        TextBox1.Text = ErrorText
+    End Sub
+
+    Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick
+        PollMailbox()
+    End Sub
+
+    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
+        PollMailbox()
+        Timer1.Start()
+    End Sub
 End Class

@@ -1,3 +1,4 @@
+Namespace SydaNo
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Class frmAttach
     Inherits System.Windows.Forms.Form
@@ -6,3 +7,4 @@ Partial Class frmAttach
     Friend WithEvents btnGoBack As Button
     Friend WithEvents btmProceed As Button
 End Class
+End Namespace

@@ -1,3 +1,5 @@
+Namespace SydaNo
 Partial Public Class frmAttach
 
 End Class
+End Namespace

@@ -1,3 +1,4 @@
+Namespace SydaNo
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class frmDictationJob
     Inherits System.Windows.Forms.Form
@@ -62,3 +63,4 @@ Partial Class frmDictationJob
     Friend WithEvents Label14 As Label
     Friend WithEvents Label17 As Label
 End Class
+End Namespace

@@ -8,6 +8,8 @@ Imports System.Threading.Thread
 Imports System.Net.Mail
 Imports System.Data.Common
 
+Namespace SydaNo
+
 Public Class frmDictationJob
 
     Public ReadOnly Property Application As System.Windows.Forms.Application
@@ -41,7 +43,7 @@ Public Class frmDictationJob
     End Sub
     Public Sub GetJobInfo()
         ' Show Job number and author details
-        Dim StrJob As String : StrJob = frmDDPMain.lblJobNumber.Text
+        Dim StrJob As String : StrJob = Me.lblJobNumber.Text
 
         Dim dbDoc As Document = Document.DatabaseInstanceFromDSN(dsn, UserID)
         ' Doubling single quotes keeps a job number containing ' inside the SQL string literal.
@@ -147,7 +149,7 @@ Public Class frmDictationJob
         Dim strSQL2 As String = Nothing
 
         ' Get the old name of the document from the DDP template extracts transaction table
-        Dim StrJob As String = frmDDPMain.lblJobNumber.Text
+        Dim StrJob As String = Me.lblJobNumber.Text
         strsql = "SELECT * FROM ""PUBLIC"".""DDPTEMPLATEEXTRACTS"" WHERE ""JOBNUMBER""=?"
         ' This reuses cnt, which the earlier Finally closed, so it can be opened again here.
         sqcmd = New OdbcCommand(strsql, cnt)
@@ -283,6 +285,17 @@ Check2:
 
     Public Class MyUtilities
 
+        ''' <summary>
+        ''' Runs the command in the command shell, which stays open (/K) when permanent, else
+        ''' closes when the command ends (/C).
+        ''' </summary>
+        Public Shared Sub RunCommandCom(command As String, arguments As String, permanent As Boolean)
+            Dim p As New ProcessStartInfo("cmd.exe", If(permanent, "/K ", "/C ") & command & " " & arguments)
+            p.UseShellExecute = False
+            Process.Start(p)
+        End Sub
+
     End Class
 
 End Class
+End Namespace

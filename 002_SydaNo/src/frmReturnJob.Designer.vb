@@ -1,3 +1,4 @@
+Namespace SydaNo
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Class frmReturnJob
     Inherits System.Windows.Forms.Form
@@ -38,3 +39,4 @@ Partial Class frmReturnJob
     Friend WithEvents Label1 As Label
     Friend WithEvents chkSpire As CheckBox
 End Class
+End Namespace

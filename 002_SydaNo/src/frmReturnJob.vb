@@ -1,4 +1,6 @@
 Imports System.Net.Mail
+
+Namespace SydaNo
 Public Class frmReturnJob
 
     'Sub for varifying correct job needs to go ahead
@@ -118,3 +120,4 @@ Public Class frmReturnJob
 
     End Function
 End Class
+End Namespace

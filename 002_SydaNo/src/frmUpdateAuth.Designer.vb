@@ -1,3 +1,4 @@
+Namespace SydaNo
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Class frmUpdateAuth
     Inherits System.Windows.Forms.Form
@@ -21,3 +22,4 @@ Partial Class frmUpdateAuth
     Friend WithEvents btnCancel As Button
     Friend WithEvents Label1 As Label
 End Class
+End Namespace

@@ -1,3 +1,4 @@
+Namespace SydaNo
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Class frmUpdateDept
     Inherits System.Windows.Forms.Form
@@ -21,3 +22,4 @@ Partial Class frmUpdateDept
     Friend WithEvents btnCancel As Button
     Friend WithEvents txtUpdateDept As TextBox
 End Class
+End Namespace

@@ -1,3 +1,4 @@
+Namespace SydaNo
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Class frmWrongDoc
     Inherits System.Windows.Forms.Form
@@ -24,3 +25,4 @@ Partial Class frmWrongDoc
     Friend WithEvents lblErrorMessage As Label
     Friend WithEvents PictureBox1 As PictureBox
 End Class
+End Namespace

@@ -123,6 +123,26 @@ Module Module1
     Public EmailBody As String
     Public AttachmentListString As String
 
+    'DDP database (ODBC)
+    Public dsn As String
+    Public UserID As String
+    Public connectionString As String
+
+    Public Sub Main()
+        LoadSettings()
+        Application.Run(frmDictationJob)
+    End Sub
+
+    ''' <summary>
+    ''' Fills the module values from the exe's appSettings, each key naming its variable.
+    ''' </summary>
+    Public Sub LoadSettings()
+        For Each key In ConfigurationManager.AppSettings.AllKeys
+            Dim field = GetType(Module1).GetField(key)
+            If field IsNot Nothing Then field.SetValue(Nothing, Convert.ChangeType(ConfigurationManager.AppSettings(key), field.FieldType))
+        Next
+    End Sub
+
     '*****************************************SQL Server Functions*****************************************
 
     Public Sub DeleteFromDPInstructions(Table As String, SearchIDColumn As String, QueryID As Integer)

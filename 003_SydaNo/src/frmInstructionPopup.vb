@@ -1,6 +1,0 @@
-''' <summary>
-''' Empty code half; its controls are declared in the designer partial.
-''' </summary>
-Public Class frmInstructionPopup
-
-End Class

@@ -1,8 +1,0 @@
-Imports System.Text.Json
-
-''' <summary>
-''' Empty code half; its controls are declared in the designer partial.
-''' </summary>
-Public Class frmReturnJob
-
-End Class
