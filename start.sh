@@ -1,0 +1,17 @@
+#!/usr/bin/env bash
+# Starts one program with the stand-ins and sample data it needs:  ./start.sh EmailAgent|SydaNo
+set -eo pipefail
+cd "$(dirname "$0")"
+top=$PWD
+bash scripts/install.sh
+dotnet build All.slnx
+export MONO_IOMAP=all
+run=$top/.run
+mkdir -p "$run/EmailSource"
+case "$1" in
+  EmailAgent)
+    [ -d "$run/Mailbox" ] || cp -r 001_EmailAgent/sample/Mailbox "$run/"
+    export OUTLOOK_MAILBOX=$run/Mailbox
+    cd "$run" && mono "$top/001_EmailAgent/src/bin/Debug/net48/EmailAgent.exe" ;;
+  *) echo "usage: $0 EmailAgent|SydaNo" >&2; exit 2 ;;
+esac

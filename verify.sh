@@ -1,0 +1,14 @@
+#!/usr/bin/env bash
+# Builds every part and runs all tests, installing what is missing and starting what the tests
+# need (Xvfb when there is no DISPLAY).
+set -eo pipefail
+cd "$(dirname "$0")"
+bash scripts/install.sh
+export MONO_IOMAP=all
+if [ -z "$DISPLAY" ]; then
+  Xvfb :97 -screen 0 1280x1024x24 >/dev/null 2>&1 &
+  trap "kill $! 2>/dev/null" EXIT
+  export DISPLAY=:97
+fi
+dotnet build All.slnx
+dotnet test All.slnx --no-build
