@@ -13,5 +13,11 @@ case "$1" in
     [ -d "$run/Mailbox" ] || cp -r 001_EmailAgent/sample/Mailbox "$run/"
     export OUTLOOK_MAILBOX=$run/Mailbox
     cd "$run" && mono "$top/001_EmailAgent/src/bin/Debug/net48/EmailAgent.exe" ;;
+  SydaNo)
+    source scripts/services.sh
+    mkdir -p "$run/LocalTemp/Temp" "$run/SRDocs" "$run/SignOff/"{BigHand,DPS,Advanced,Crescendo,Winscribe}
+    cp -r 004_SydaNo/data/Templates "$run/"
+    export PATH=$top/stubs/bin:$PATH
+    cd "$run" && mono "$top/004_SydaNo/src/bin/Debug/net48/SydaNo.exe" ;;
   *) echo "usage: $0 EmailAgent|SydaNo" >&2; exit 2 ;;
 esac

@@ -14,6 +14,58 @@ Public Class frmDictationJob
 
     Public ReadOnly Property Application As System.Windows.Forms.Application
 
+    ''' <summary>
+    ''' Loads the typist's current job from TypistJobMap, shows it and its instructions.
+    ''' </summary>
+    Private Sub frmDictationJob_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        GetConfigDetails()
+        SelectIntQuery(DPInstructionsConnection, "TypistJobMap", "CurrentJobID", "TypistID", TypistId)
+        JobNumber = ReturnInteger
+        ReturnInteger = 0
+        LoadJobValues()
+        lblJobNumber.Text = JobNumber
+        Try
+            GetJobInfo()
+        Catch ex As Exception
+            ResetForm()
+        End Try
+        frmInstructionPopup.Show()
+    End Sub
+
+    Private Sub btnView_Click(sender As Object, e As EventArgs) Handles btnView.Click
+        frmInstructionPopup.Show()
+    End Sub
+
+    Private Sub btnEmailHD_Click(sender As Object, e As EventArgs) Handles btnEmailHD.Click
+        frmEmailHelpdesk.Show()
+    End Sub
+
+    ''' <summary>
+    ''' The return form enables these buttons again when it closes.
+    ''' </summary>
+    Private Sub btnReturnJob_Click(sender As Object, e As EventArgs) Handles btnReturnJob.Click
+        NumOfAttachDocs = lstFiles.Items.Count
+        For Each btn In {btnStartJob, btnReturnJob, btnWithdraw, btnAddFiles, btnView, btnClear, btnRemoveFiles}
+            btn.Enabled = False
+        Next
+        Dim ReturnForm As New RalteTia_Plus.frmReturnJob
+        ReturnForm.Show()
+    End Sub
+
+    Private Sub btnAddFiles_Click(sender As Object, e As EventArgs) Handles btnAddFiles.Click
+        If OpenFileDialog1.ShowDialog() = DialogResult.OK Then
+            lstFiles.Items.AddRange(OpenFileDialog1.FileNames)
+        End If
+    End Sub
+
+    Private Sub btnRemoveFiles_Click(sender As Object, e As EventArgs) Handles btnRemoveFiles.Click
+        If lstFiles.SelectedIndex >= 0 Then lstFiles.Items.RemoveAt(lstFiles.SelectedIndex)
+    End Sub
+
+    Private Sub btnClear_Click(sender As Object, e As EventArgs) Handles btnClear.Click
+        lstFiles.Items.Clear()
+    End Sub
+
     Public Sub GetConfigDetails()
         ' Get email from config
         Dim AssmVersion As String : AssmVersion = Application.ProductVersion

@@ -4,5 +4,9 @@ Namespace SydaNo
 ''' </summary>
 Public Class frmWrongDoc
 
+    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
+        Me.Close()
+    End Sub
+
 End Class
 End Namespace

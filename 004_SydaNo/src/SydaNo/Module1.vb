@@ -128,6 +128,48 @@ Module Module1
     Public UserID As String
     Public connectionString As String
 
+    ''' <summary>
+    ''' Reads the current job's values once, from its row in the Winscribe job table, and whether
+    ''' it came back from checking (and from which typist) from CheckedJobs.
+    ''' </summary>
+    Public Sub LoadJobValues()
+        Dim JobText = Function(Column As String) As String
+                          ReturnString = ""
+                          SelectStrQuery(WinscribeConnection, "job", Column, "J_JNUMBER", JobNumber)
+                          Return ReturnString
+                      End Function
+        Dim JobInteger = Function(Connection As String, Table As String, Column As String, SearchColumn As String) As Integer
+                             ReturnInteger = 0
+                             SelectIntQuery(Connection, Table, Column, SearchColumn, JobNumber)
+                             Return ReturnInteger
+                         End Function
+        AuthorEmail = JobText("J_AUTHOREMAIL")
+        AuthorCC = JobText("J_AUTHORCC")
+        SubjectLine = JobText("J_SUBJECT")
+        AuthorFullName = JobText("J_AUTHORNAME")
+        DepartmentName = JobText("J_DEPTNAME")
+        DepartmentGroup = JobText("J_DEPTGROUP")
+        DueByTime = JobText("J_DUEBY")
+        StartJobTime = JobText("J_STARTTIME")
+        UserField1 = JobText("J_USERFIELD1")
+        UserField2 = JobText("J_USERFIELD2")
+        UserField3 = JobText("J_USERFIELD3")
+        UserField4 = JobText("J_USERFIELD4")
+        UserField5 = JobText("J_USERFIELD5")
+        BHWorkFLowID = JobText("J_BHWORKFLOWID")
+        BHEtag = JobText("J_BHETAG")
+        ReturnString = ""
+        JobTypeID = JobInteger(WinscribeConnection, "job", "J_JOBTYPE", "J_JNUMBER")
+        JobPriority = JobInteger(WinscribeConnection, "job", "J_PRIORITY", "J_JNUMBER")
+        URGENTFLAG = JobInteger(WinscribeConnection, "job", "J_URGENT", "J_JNUMBER")
+        JobLength = JobInteger(WinscribeConnection, "job", "J_LENGTH", "J_JNUMBER")
+        SRStatus = JobInteger(WinscribeConnection, "job", "J_SRSTATUS", "J_JNUMBER")
+        EncryptEmail = JobInteger(WinscribeConnection, "job", "J_ENCRYPT", "J_JNUMBER")
+        JobForChecking = JobInteger(DPInstructionsConnection, "CheckedJobs", "JobNumber", "JobNumber")
+        OriginalTypist = JobInteger(DPInstructionsConnection, "CheckedJobs", "TypistID", "JobNumber")
+        ReturnInteger = 0
+    End Sub
+
     Public Sub Main()
         LoadSettings()
         Application.Run(frmDictationJob)

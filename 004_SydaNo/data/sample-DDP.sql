@@ -1,0 +1,7 @@
+-- Sample data for the DDP database.
+USE "PUBLIC";
+DELETE FROM "TYPING_QUEUE"; DELETE FROM "AUTHOR"; DELETE FROM "DDPMY_USER_PROFILE"; DELETE FROM "DDPTEMPLATEEXTRACTS";
+INSERT INTO "TYPING_QUEUE" VALUES ('4026331', 'AA', 'Example Law', '50', 'author@client.example', 'typist7');
+INSERT INTO "AUTHOR" VALUES ('AA', 'Alex Author');
+INSERT INTO "DDPMY_USER_PROFILE" VALUES ('AA', 'typist7');
+INSERT INTO "DDPTEMPLATEEXTRACTS" VALUES ('4026331', 'Templates', 'Templates/letter.txt', 'Outgoing', 'Demo');

@@ -1,0 +1,34 @@
+# Sourced by verify.sh and start.sh: starts MariaDB (DDP database) and the SQL Server stand-in
+# with private data under $run, loads the schemas and sample data, and stops both on exit.
+top=${top:-$PWD}
+data=$top/004_SydaNo/data
+mkdir -p "$run/mysql" "$run/sql"
+pids=""
+trap 'kill $pids 2>/dev/null' EXIT
+if [ ! -d "$run/mysql/mysql" ]; then
+  mariadb-install-db --no-defaults --datadir="$run/mysql" --user=root --auth-root-authentication-method=normal >/dev/null
+fi
+mariadbd --no-defaults --datadir="$run/mysql" --user=root --port=3307 --bind-address=127.0.0.1 \
+  --socket="$run/mysql.sock" --sql-mode=ANSI_QUOTES >"$run/mysql.log" 2>&1 &
+pids="$pids $!"
+for i in $(seq 60); do mariadb --no-defaults -uroot --socket="$run/mysql.sock" -e "select 1" >/dev/null 2>&1 && break; sleep 0.5; done
+mariadb --no-defaults -uroot --socket="$run/mysql.sock" -e 'DROP DATABASE IF EXISTS "PUBLIC"' --init-command="SET sql_mode='ANSI_QUOTES'"
+cat "$data/DDP.sql" "$data/sample-DDP.sql" | mariadb --no-defaults -uroot --socket="$run/mysql.sock" --init-command="SET sql_mode='ANSI_QUOTES'"
+mariadb --no-defaults -uroot --socket="$run/mysql.sock" -e "CREATE USER IF NOT EXISTS 'ddp'@'localhost'; GRANT ALL ON \`PUBLIC\`.* TO 'ddp'@'localhost';"
+cat > "$run/odbc.ini" <<INI
+[DDP]
+Driver = /usr/lib/x86_64-linux-gnu/odbc/libmaodbc.so
+Server = 127.0.0.1
+Port = 3307
+Database = PUBLIC
+InitStmt = SET sql_mode='ANSI_QUOTES'
+INI
+export ODBCINI=$run/odbc.ini
+for db in Winscribe DPInstructions; do
+  rm -f "$run/sql/$db.db"
+  python3 -c 'import sqlite3,sys; c=sqlite3.connect(sys.argv[1]); [c.executescript(open(f).read()) for f in sys.argv[2:]]; c.commit()' \
+    "$run/sql/$db.db" "$data/$db.sql" "$data/sample-$db.sql"
+done
+dotnet "$top/stubs/SqlServer/bin/Debug/net10.0/SqlServer.dll" 14330 "$run/sql" >"$run/sqlserver.log" 2>&1 &
+pids="$pids $!"
+export SAMPLE_DATA=$data
