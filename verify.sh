@@ -7,8 +7,11 @@ bash scripts/install.sh
 export MONO_IOMAP=all
 if [ -z "$DISPLAY" ]; then
   Xvfb :97 -screen 0 1280x1024x24 >/dev/null 2>&1 &
-  trap "kill $! 2>/dev/null" EXIT
+  xvfb=$!
   export DISPLAY=:97
 fi
 dotnet build All.slnx
+top=$PWD run=$PWD/.run/test
+source scripts/services.sh
+export PATH=$top/stubs/bin:$PATH
 dotnet test All.slnx --no-build

@@ -1,0 +1,70 @@
+' Test helper: resets the stand-in databases to the sample data, points SydaNo's folders at a
+' temporary folder, and answers the program's message boxes so that no test hangs.
+Public Module Desk
+    Public Root As String
+    Public Messages As New List(Of String)
+
+    Public Sub Reset()
+        Module1.LoadSettings()
+        ' The test host's application base has no trailing separator, so the program's
+        ' BaseDirectory & "config.ddp" names a file beside the test folder.
+        Dim appBase = AppDomain.CurrentDomain.BaseDirectory
+        If Not appBase.EndsWith("/") Then File.Copy(Path.Combine(appBase, "config.ddp"), appBase & "config.ddp", True)
+        For Each catalog In {"Winscribe", "DPInstructions"}
+            Using cnt As New SqlConnection(If(catalog = "Winscribe", WinscribeConnection, DPInstructionsConnection)),
+                  cmd As New SqlCommand(File.ReadAllText(Path.Combine(Environment.GetEnvironmentVariable("SAMPLE_DATA"), "sample-" & catalog & ".sql")), cnt)
+                cnt.Open()
+                cmd.ExecuteNonQuery()
+            End Using
+        Next
+        Root = Path.Combine(Path.GetTempPath(), "sydano-" & Guid.NewGuid().ToString("N")) & "/"
+        EmailPath = Root & "Email/"
+        LocalTempFolder = Root
+        DPSPath = Root & "DPS/" : BHInteropPath = Root & "BH/" : ADDPath = Root & "ADD/" : CrescendoPath = Root & "Cres/"
+        For Each folder In {EmailPath, Root & "Temp", DPSPath, BHInteropPath, ADDPath, CrescendoPath}
+            Directory.CreateDirectory(folder)
+        Next
+        Messages.Clear()
+        For Each form In Application.OpenForms.Cast(Of Form).ToList()
+            form.Close()
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Runs the action with a timer that closes each message box it opens, keeping its text.
+    ''' </summary>
+    Public Sub Answering(action As Action)
+        Using timer As New Timer With {.Interval = 200}
+            AddHandler timer.Tick, Sub()
+                                       For Each box In Application.OpenForms.Cast(Of Form).Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
+                                           Messages.Add(box.Text & ": " & CStr(box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(box)))
+                                           box.Close()
+                                       Next
+                                   End Sub
+            timer.Start()
+            action()
+            For i = 1 To 10
+                Application.DoEvents()
+                Threading.Thread.Sleep(50)
+            Next
+        End Using
+    End Sub
+
+    Public Function Scalar(connection As String, sql As String) As Object
+        Using cnt As New SqlConnection(connection), cmd As New SqlCommand(sql, cnt)
+            cnt.Open()
+            Return cmd.ExecuteScalar()
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' The program splits file names at backslashes, as a Windows file dialog gives them.
+    ''' </summary>
+    Public Function WindowsPath(name As String) As String
+        Return (Root & name).Replace("/", "\")
+    End Function
+
+    Public Function OpenForm(Of T As Form)() As T
+        Return Application.OpenForms.OfType(Of T)().LastOrDefault()
+    End Function
+End Module

@@ -1,0 +1,158 @@
+Imports Program = My.MyProject
+
+' The typist's jobs, driven through the real forms against the stand-in databases.
+<Collection("Desk")>
+Public Class DeskTests
+
+    Public Sub New()
+        Desk.Reset()
+    End Sub
+
+    Private Function StartDesk() As frmDictationJob
+        Dim main = Program.Forms.frmDictationJob
+        Answering(Sub() main.Show())
+        Return main
+    End Function
+
+    <Fact>
+    Public Sub StartLoadsTheTypistsCurrentJob()
+        Dim main = StartDesk()
+        Assert.Equal("4026331", main.lblJobNumber.Text)
+        Assert.Equal("AA", main.lblAuthor.Text)
+        Assert.Equal("Example Law", main.lblDepartment.Text)
+        Assert.Equal("author@client.example", main.txtEmail.Text)
+        Assert.Equal("partner@client.example", AuthorCC)
+        Assert.Equal("Use UK spelling. Sign letters as Alex Author.", OpenForm(Of frmInstructionPopup)().lblAuthorInstructions.Text)
+        Assert.Equal("Alex Author now dictates on the mobile app.", OpenForm(Of frmUpdateAuth)().txtUpdateAuth.Text)
+        Assert.Equal("Example Law has a new address.", OpenForm(Of frmUpdateDept)().txtUpdateDept.Text)
+        Assert.Equal(7L, Scalar(DPInstructionsConnection, "SELECT TypistID FROM TypistNotifyAuthor WHERE AuthorID = 12"))
+    End Sub
+
+    <Fact>
+    Public Sub SendQueuesTheReturnEmailAndSignsTheJobOff()
+        Dim main = StartDesk()
+        File.WriteAllText(Root & "4026331_letter.docx", "doc")
+        main.lstFiles.Items.Add(WindowsPath("4026331_letter.docx"))
+        Answering(Sub() main.btnReturnJob.PerformClick())
+        Dim returnForm = OpenForm(Of RalteTia_Plus.frmReturnJob)()
+        Assert.False(main.btnStartJob.Enabled)
+        Assert.Equal("URGENT TYPING COMPLETE Winscribe job 4026331 - letter to client", returnForm.txtSubject.Text)
+        Assert.Equal("There is 1 attachment with this email.", returnForm.lblAttachCount.Text)
+        Answering(Sub() returnForm.btnSend.PerformClick())
+
+        Dim mail = File.ReadAllLines(EmailPath & "4026331.txt")
+        Assert.Equal("To: author@client.example", mail(0))
+        Assert.Equal("CC: partner@client.example", mail(1))
+        Assert.Equal("Subject: URGENT TYPING COMPLETE Winscribe job 4026331 - letter to client", mail(2))
+        Assert.Equal("Attachments: " & WindowsPath("4026331_letter.docx"), mail(3))
+        Assert.StartsWith("Body: <html>", mail(4))
+        Assert.Equal(4026331L, Scalar(DPInstructionsConnection, "SELECT JobNumber FROM ReturnedJobs"))
+        Assert.Contains("<UniqueId>DPS-4026331</UniqueId>", File.ReadAllText(DPSPath & "DPS-4026331.xml"))
+        Assert.True(main.btnStartJob.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub AnAttachmentOfAnotherJobIsRefused()
+        Dim main = StartDesk()
+        main.lstFiles.Items.Add(WindowsPath("4026332_other.docx"))
+        Answering(Sub() main.btnReturnJob.PerformClick())
+        Answering(Sub() OpenForm(Of RalteTia_Plus.frmReturnJob)().btnSend.PerformClick())
+        Assert.NotNull(OpenForm(Of frmWrongDoc)())
+        Assert.False(File.Exists(EmailPath & "4026331.txt"))
+    End Sub
+
+    <Fact>
+    Public Sub SignWithoutReturnLogsTheJobAndClearsTheTypistsJob()
+        Dim main = StartDesk()
+        Answering(Sub() main.btnReturnJob.PerformClick())
+        Dim returnForm = OpenForm(Of RalteTia_Plus.frmReturnJob)()
+        returnForm.chkSignNoReturn.Checked = True
+        Answering(Sub() returnForm.btnSend.PerformClick())
+        Assert.Equal(0L, Scalar(DPInstructionsConnection, "SELECT CurrentJobID FROM TypistJobMap WHERE TypistID = 7"))
+        Assert.Equal(2L, Scalar(WinscribeConnection, "SELECT COUNT(*) FROM joblog WHERE JL_JOBNO = 4026331"))
+        Assert.Equal(11L, Scalar(WinscribeConnection, "SELECT J_STATUS FROM job WHERE J_JNUMBER = 4026331"))
+        Assert.NotNull(Scalar(WinscribeConnection, "SELECT J_CODATE FROM job WHERE J_JNUMBER = 4026331"))
+        Assert.False(File.Exists(EmailPath & "4026331.txt"))
+    End Sub
+
+    <Fact>
+    Public Sub CheckingSendsTheJobToTheHelpdesk()
+        StartDesk()
+        Answering(Sub() Program.Forms.frmDictationJob.btnEmailHD.PerformClick())
+        Dim helpdesk = OpenForm(Of frmEmailHelpdesk)()
+        Answering(Sub() helpdesk.btnSend.PerformClick())
+        Assert.Contains(Messages, Function(m) m.Contains("Please choose Query or Checking"))
+        helpdesk.rdCheck.Checked = True
+        helpdesk.GetType().GetMethod("lnkUnclears_LinkClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(helpdesk, {Nothing, Nothing})
+        Assert.EndsWith("Unclears", helpdesk.txtQuery.Text)
+        File.WriteAllText(Root & "4026331_letter.docx", "doc")
+        helpdesk.lstFiles.Items.Add(WindowsPath("4026331_letter.docx"))
+        Answering(Sub() helpdesk.btnSend.PerformClick())
+        Assert.Equal(5L, Scalar(WinscribeConnection, "SELECT J_STATUS FROM job WHERE J_JNUMBER = 4026331"))
+        Assert.Equal(145L, Scalar(WinscribeConnection, "SELECT J_TGROUP FROM job WHERE J_JNUMBER = 4026331"))
+        Assert.Equal(7L, Scalar(DPInstructionsConnection, "SELECT TypistID FROM CheckedJobs WHERE JobNumber = 4026331"))
+        Assert.Equal(0L, Scalar(DPInstructionsConnection, "SELECT CurrentJobID FROM TypistJobMap WHERE TypistID = 7"))
+    End Sub
+
+    <Theory>
+    <InlineData(917, 1, 1, 1, "URGENT S")>
+    <InlineData(231, 0, 0, 0, "HIGH PRIORITY S")>
+    <InlineData(50, 0, 0, 0, "TYPING COMPLETE S")>
+    <InlineData(12, 1, 0, 1, "URGENT S")>
+    <InlineData(12, 2, 0, 1, "S")>
+    Public Sub SubjectFollowsDepartmentAndUrgency(department As Integer, jobType As Integer, priority As Integer, urgent As Integer, subject As String)
+        DepartmentID = department : JobTypeID = jobType : JobPriority = priority : URGENTFLAG = urgent
+        SubjectLine = "S" : AuthorCC = "" : CheckJobs = "N"
+        Using returnForm As New RalteTia_Plus.frmReturnJob
+            returnForm.Show()
+            Assert.Equal(subject, returnForm.txtSubject.Text)
+        End Using
+    End Sub
+
+    <Theory>
+    <InlineData("BigHand", "BH/4026331.doc", "BigHand Interop")>
+    <InlineData("Advanced", "ADD/ADD-0123456789-abcdef-0123456789-abc.xml", "<UniqueId>ADD-0123456789-abcdef-0123456789-abc</UniqueId>")>
+    <InlineData("Crescendo", "Cres/4026331.d00", "nJobNumber=4026331")>
+    Public Sub SignOffFileFollowsTheDictationSystem(system As String, file As String, content As String)
+        JobNumber = 4026331
+        LoadJobValues()
+        DictationSystem = system
+        Using returnForm As New RalteTia_Plus.frmReturnJob
+            returnForm.SaveSignOffFile()
+        End Using
+        Assert.Contains(content, IO.File.ReadAllText(Root & file))
+    End Sub
+
+    <Fact>
+    Public Sub CurrentJobValuesComeFromTheJobRowAndCheckedJobs()
+        InsertIntoDB(DPInstructionsConnection, "CheckedJobs", "4026331 , 3")
+        JobNumber = 4026331
+        LoadJobValues()
+        Assert.Equal("Winscribe job 4026331 - letter to client", SubjectLine)
+        Assert.Equal("Example Law", DepartmentName)
+        Assert.Equal(125, JobLength)
+        Assert.Equal("etag-77", BHEtag)
+        Assert.Equal(4026331, JobForChecking)
+        Assert.Equal(3, OriginalTypist)
+    End Sub
+
+    <Fact>
+    Public Sub ModuleHelpersReadAndWriteTheDatabases()
+        UpdateDatabase("job", "J_SUBJECT", "It's new", "J_JNUMBER", "4026331", WinscribeConnection)
+        SelectStrQuery(WinscribeConnection, "job", "J_SUBJECT", "J_JNUMBER", "4026331")
+        Assert.Equal("It's new", ReturnString)
+        UpdateJobReturnDate(4026331, New Date(2026, 12, 15, 10, 30, 0))
+        Assert.Equal("2026-12-15 10:30:00.000", Scalar(WinscribeConnection, "SELECT J_CODATE FROM job"))
+        InsertIntoOrphanQuery(DPInstructionsConnection, "ReturnedJobs", 4026331)
+        DeleteFromDPInstructions("ReturnedJobs", "JobNumber", 4026331)
+        Assert.Equal(0L, Scalar(DPInstructionsConnection, "SELECT COUNT(*) FROM ReturnedJobs"))
+        Assert.Throws(Of SqlException)(Sub() SelectIntQuery(WinscribeConnection, "nojob", "x", "y", "1"))
+    End Sub
+
+    <Fact>
+    Public Sub DocumentQueriesTheDdpDatabaseThroughTheDsn()
+        Dim doc = Document.DatabaseInstanceFromDSN(dsn, UserID)
+        doc.ExecuteQuery("Select * from ""PUBLIC"".""AUTHOR"" WHERE ""INITIALS""='AA'")
+        Assert.Equal("Alex Author", doc.TableResults.Rows(0)("FULL_NAME"))
+    End Sub
+End Class
