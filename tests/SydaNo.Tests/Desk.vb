@@ -9,7 +9,10 @@ Public Module Desk
         ' The test host's application base has no trailing separator, so the program's
         ' BaseDirectory & "config.ddp" names a file beside the test folder.
         Dim appBase = AppDomain.CurrentDomain.BaseDirectory
-        If Not appBase.EndsWith("/") Then File.Copy(Path.Combine(appBase, "config.ddp"), appBase & "config.ddp", True)
+        If Not appBase.EndsWith("/") Then
+            File.Copy(Path.Combine(appBase, "config.ddp"), appBase & "config.ddp", True)
+            File.Copy(Path.Combine(appBase, "Private.ppk"), appBase & "Private.ppk", True)
+        End If
         For Each catalog In {"Winscribe", "DPInstructions"}
             Using cnt As New SqlConnection(If(catalog = "Winscribe", WinscribeConnection, DPInstructionsConnection)),
                   cmd As New SqlCommand(File.ReadAllText(Path.Combine(Environment.GetEnvironmentVariable("SAMPLE_DATA"), "sample-" & catalog & ".sql")), cnt)

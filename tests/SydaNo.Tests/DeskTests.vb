@@ -62,6 +62,28 @@ Public Class DeskTests
     End Sub
 
     <Fact>
+    Public Sub InCaseReturnStopsAtTheLicenceRefusalAndStillRecordsTheReturn()
+        Dim main = StartDesk()
+        DictationSystem = "In-Case"
+        Answering(Sub() main.btnReturnJob.PerformClick())
+        Answering(Sub() OpenForm(Of RalteTia_Plus.frmReturnJob)().btnSend.PerformClick())
+        Assert.Contains(Messages, Function(m) m.Contains("not unlocked"))
+        Assert.Equal(4026331L, Scalar(DPInstructionsConnection, "SELECT JobNumber FROM ReturnedJobs"))
+    End Sub
+
+    <Fact>
+    Public Sub ClarifyAndCancelLeaveTheJobOpen()
+        Dim main = StartDesk()
+        Answering(Sub() main.btnReturnJob.PerformClick())
+        Dim returnForm = OpenForm(Of RalteTia_Plus.frmReturnJob)()
+        returnForm.btnClarify.PerformClick()
+        Assert.StartsWith("I would be grateful", returnForm.txtBody.Text)
+        returnForm.btnCancel.PerformClick()
+        Assert.True(main.btnReturnJob.Enabled)
+        Assert.Equal(0L, Scalar(DPInstructionsConnection, "SELECT COUNT(*) FROM ReturnedJobs"))
+    End Sub
+
+    <Fact>
     Public Sub SignWithoutReturnLogsTheJobAndClearsTheTypistsJob()
         Dim main = StartDesk()
         Answering(Sub() main.btnReturnJob.PerformClick())
