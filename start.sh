@@ -18,6 +18,6 @@ case "$1" in
     mkdir -p "$run/LocalTemp/Temp" "$run/SRDocs" "$run/SignOff/"{BigHand,DPS,Advanced,Crescendo,Winscribe}
     cp -r 004_SydaNo/data/Templates "$run/"
     export PATH=$top/stubs/bin:$PATH
-    cd "$run" && mono "$top/004_SydaNo/src/bin/Debug/net48/SydaNo.exe" ;;
+    cd "$run" && unshare -u sh -c "hostname DDSDRV01 && mono '$top/004_SydaNo/src/bin/Debug/net48/SydaNo.exe'" ;;
   *) echo "usage: $0 EmailAgent|SydaNo" >&2; exit 2 ;;
 esac
