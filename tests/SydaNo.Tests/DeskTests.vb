@@ -29,6 +29,15 @@ Public Class DeskTests
     End Sub
 
     <Fact>
+    Public Sub ClosingThePopUpOfAnSrJobOpensTheRecognisedDocument()
+        StartDesk()
+        SRStatus = 1 : JobTypeID = 82 : SRDocFolder = "SRDocs\"
+        Environment.SetEnvironmentVariable("CMD_LOG", Root & "cmd.log")
+        Answering(Sub() OpenForm(Of frmInstructionPopup)().btnNext.PerformClick())
+        Assert.Matches("^/K ""?SRDocs.4026331\.docm""? /W$", File.ReadAllText(Root & "cmd.log").Trim())
+    End Sub
+
+    <Fact>
     Public Sub SendQueuesTheReturnEmailAndSignsTheJobOff()
         Dim main = StartDesk()
         File.WriteAllText(Root & "4026331_letter.docx", "doc")
