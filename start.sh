@@ -18,6 +18,8 @@ case "$1" in
     mkdir -p "$run/LocalTemp/Temp" "$run/SRDocs" "$run/SignOff/"{BigHand,DPS,Advanced,Crescendo,Winscribe}
     cp -r 004_SydaNo/data/Templates "$run/"
     export PATH=$top/stubs/bin:$PATH
-    cd "$run" && unshare -u sh -c "hostname DDSDRV01 && mono '$top/004_SydaNo/src/bin/Debug/net48/SydaNo.exe'" ;;
+    # A private hosts file points the mail hosts at the stand-ins; the main screen derives the
+    # workstation's share from its name, which must have 8 characters.
+    cd "$run" && unshare -mu sh -c "mount --bind '$top/stubs/hosts' /etc/hosts && hostname DDSDRV01 && mono '$top/004_SydaNo/src/bin/Debug/net48/SydaNo.exe'" ;;
   *) echo "usage: $0 EmailAgent|SydaNo" >&2; exit 2 ;;
 esac

@@ -14,4 +14,5 @@ dotnet build All.slnx
 top=$PWD run=$PWD/.run/test
 source scripts/services.sh
 export PATH=$top/stubs/bin:$PATH
-dotnet test All.slnx --no-build
+# The programs reach the stand-ins through a private hosts file.
+unshare -m sh -c "mount --bind '$top/stubs/hosts' /etc/hosts && dotnet test All.slnx --no-build"

@@ -32,3 +32,18 @@ done
 dotnet "$top/stubs/SqlServer/bin/Debug/net10.0/SqlServer.dll" 14330 "$run/sql" >"$run/sqlserver.log" 2>&1 &
 pids="$pids $!"
 export SAMPLE_DATA=$data
+# Office 365 / Graph / BigHand stand-in: a CA and a server certificate for the mail hosts, which
+# Mono trusts through a private XDG_CONFIG_HOME; mail lands in $run/mail.
+if [ ! -f "$run/server.pfx" ]; then
+  openssl req -x509 -newkey rsa:2048 -nodes -keyout "$run/ca.key" -out "$run/ca.crt" -days 30 -subj "/CN=Stand-in CA" 2>/dev/null
+  openssl req -newkey rsa:2048 -nodes -keyout "$run/server.key" -out "$run/server.csr" -subj "/CN=stand-in" 2>/dev/null
+  printf 'subjectAltName=DNS:smtp.office365.com,DNS:login.microsoftonline.com,DNS:graph.microsoft.com\nextendedKeyUsage=serverAuth\n' >"$run/san.ext"
+  openssl x509 -req -in "$run/server.csr" -CA "$run/ca.crt" -CAkey "$run/ca.key" -CAcreateserial -out "$run/server.crt" -days 30 -extfile "$run/san.ext" 2>/dev/null
+  openssl pkcs12 -export -out "$run/server.pfx" -inkey "$run/server.key" -in "$run/server.crt" -passout pass: 
+fi
+export XDG_CONFIG_HOME=$run
+cert-sync --user "$run/ca.crt" >/dev/null
+export MAIL_OUT=$run/mail
+OPENSSL_CONF=$top/stubs/Office365/openssl.cnf dotnet "$top/stubs/Office365/bin/Debug/net10.0/Office365.dll" "$MAIL_OUT" "$run/server.pfx" >"$run/office365.log" 2>&1 &
+pids="$pids $!"
+sleep 2

@@ -28,7 +28,7 @@ namespace GraphAPIEmailer
         }
 
         // Azure
-        private const string tenantId = "tenant_id";
+        private const string tenantId = "tenant-id";
         private const string clientId = "client_id";
         private const string clientSecret = "client_secret";
 

@@ -1,26 +1,33 @@
+using System;
 using System.Collections.Generic;
+using System.IO;
+using System.Linq;
 using System.Threading.Tasks;
 using Xunit;
 using Emailer = GraphAPIEmailer.GraphAPIEmailer;
 
-// 006 as SydaNo calls it, with no sign-in server to reach: the failures come back as ReturnCode
-// and LogMessages, never as exceptions.
+// 006 as SydaNo calls it, against the Graph stand-in: failures come back as -1 with the log.
 public class SendMailTests
 {
+    static List<string> To(string address) => new List<string> { address };
+
     [Fact]
-    public async Task AnUnreadableAttachmentFailsTheSendWithItsLog()
+    public async Task SendsTheMailWithItsAttachment()
     {
-        Emailer.ClearLog();
-        var code = await Emailer.SendMail("Subject", "HTML", "<p>x</p>", "helpdesk@raltetia.example",
-            new List<string> { "notifications@raltetia.example" }, null, new List<string> { "/no/such/file.docx" });
-        Assert.Equal(-1, code);
-        Assert.Contains("Erroring SendMail", Emailer.LogMessages);
+        var attachment = Path.GetTempFileName();
+        File.WriteAllText(attachment, "report");
+        var subject = "G1 " + Guid.NewGuid();
+        Assert.Equal(0, await Emailer.SendMail(subject, "HTML", "<p>x</p>", "helpdesk@raltetia.example", To("a@client.example"), To("b@client.example"), To(attachment)));
+        var mail = Directory.GetFiles(Environment.GetEnvironmentVariable("MAIL_OUT"), "*-graph.json").Select(File.ReadAllText).Single(m => m.Contains(subject));
+        Assert.Contains("\"contentBytes\":\"cmVwb3J0\"", mail);
+        Assert.Contains("b@client.example", mail);
     }
 
     [Fact]
-    public async Task ANullContentTypeFailsTheSend()
+    public async Task ARefusedOrUnbuildableSendReturnsMinusOneWithTheLog()
     {
-        Emailer.ClearLog();
-        Assert.Equal(-1, await Emailer.SendMail("Subject", null, "x", "helpdesk@raltetia.example", new List<string> { "a@b.example" }));
+        Assert.Equal(-1, await Emailer.SendMail("Refused", "HTML", "x", "helpdesk@raltetia.example", To("not-an-address")));
+        Assert.Contains("Erroring SendMail", Emailer.LogMessages);
+        Assert.Equal(-1, await Emailer.SendMail("Subject", "HTML", "x", "helpdesk@raltetia.example", To("a@client.example"), null, To("/no/such/file.docx")));
     }
 }

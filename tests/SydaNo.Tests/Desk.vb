@@ -67,6 +67,20 @@ Public Module Desk
         Return (Root & name).Replace("/", "\")
     End Function
 
+    ''' <summary>
+    ''' Waits for the mail stand-in to write a mail of this kind (smtp, graph, bighand) holding
+    ''' the text, and returns its content.
+    ''' </summary>
+    Public Function WaitForMail(kind As String, text As String) As String
+        For i = 1 To 200
+            Application.DoEvents()
+            Dim found = Directory.GetFiles(Environment.GetEnvironmentVariable("MAIL_OUT"), "*-" & kind & ".*").Select(Function(f) File.ReadAllText(f)).FirstOrDefault(Function(m) m.Contains(text))
+            If found IsNot Nothing Then Return found
+            Threading.Thread.Sleep(100)
+        Next
+        Throw New TimeoutException("No " & kind & " mail with " & text & ": " & String.Join(" | ", Messages))
+    End Function
+
     Public Function OpenForm(Of T As Form)() As T
         Return Application.OpenForms.OfType(Of T)().LastOrDefault()
     End Function

@@ -123,6 +123,41 @@ Public Class DeskTests
         Assert.Equal(145L, Scalar(WinscribeConnection, "SELECT J_TGROUP FROM job WHERE J_JNUMBER = 4026331"))
         Assert.Equal(7L, Scalar(DPInstructionsConnection, "SELECT TypistID FROM CheckedJobs WHERE JobNumber = 4026331"))
         Assert.Equal(0L, Scalar(DPInstructionsConnection, "SELECT CurrentJobID FROM TypistJobMap WHERE TypistID = 7"))
+        Assert.Contains("4026331_letter.docx", WaitForMail("smtp", "Job Number: 4026331 Sent for checking"))
+    End Sub
+
+    <Fact>
+    Public Sub AQueryReachesTheHelpdesk()
+        StartDesk()
+        Answering(Sub() Program.Forms.frmDictationJob.btnEmailHD.PerformClick())
+        Dim helpdesk = OpenForm(Of frmEmailHelpdesk)()
+        helpdesk.rdQuery.Checked = True
+        helpdesk.txtQuery.Text = "Unclear name at 2:10"
+        Answering(Sub() helpdesk.btnSend.PerformClick())
+        Assert.Contains("Unclear name at 2:10", WaitForMail("smtp", "Sent for query"))
+    End Sub
+
+    <Fact>
+    Public Sub ReturnNoticesGoThroughGraph()
+        Dim main = StartDesk()
+        DPSPath = Root & "missing/"
+        Answering(Sub() main.btnReturnJob.PerformClick())
+        Dim returnForm = OpenForm(Of RalteTia_Plus.frmReturnJob)()
+        returnForm.txtTo.Text = "new.author@client.example"
+        returnForm.chkSpire.Checked = True
+        Answering(Sub() returnForm.btnSend.PerformClick())
+        Assert.Contains("new.author@client.example", WaitForMail("graph", "DEFAULTS CHANGED"))
+        Assert.Contains("Please return the audio for job 4026331", WaitForMail("graph", "Return Audio to Spire"))
+        Assert.Contains("DirectoryNotFound", WaitForMail("graph", "EMAIL FAILED TO SEND - WS JOB: 4026331"))
+    End Sub
+
+    <Fact>
+    Public Sub BigHandV2CallsTheMiddlewareWithTheJobsIds()
+        Dim main = StartDesk()
+        DictationSystem = "BigHand V2"
+        Answering(Sub() main.btnReturnJob.PerformClick())
+        Answering(Sub() OpenForm(Of RalteTia_Plus.frmReturnJob)().btnSend.PerformClick())
+        Assert.Equal("itemId=bh-item-77" & vbLf & "option=Complete" & vbLf & "clientName=Example Law" & vbLf & "Etag=""etag-77""" & vbLf, WaitForMail("bighand", "bh-item-77"))
     End Sub
 
     <Theory>
