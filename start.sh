@@ -21,5 +21,11 @@ case "$1" in
     # A private hosts file points the mail hosts at the stand-ins; the main screen derives the
     # workstation's share from its name, which must have 8 characters.
     cd "$run" && unshare -mu sh -c "mount --bind '$top/stubs/hosts' /etc/hosts && hostname DDSDRV01 && mono '$top/004_SydaNo/src/bin/Debug/net48/SydaNo.exe'" ;;
-  *) echo "usage: $0 EmailAgent|SydaNo" >&2; exit 2 ;;
+  005|006)
+    # The GraphAPIEmailer example of that part sends one mail with one attachment.
+    source scripts/services.sh
+    echo "Example attachment" >"$run/example.txt"
+    unshare -m sh -c "mount --bind '$top/stubs/hosts' /etc/hosts && mono '$top/$1_GraphAPIEmailer/example/bin/Debug/net48/Example.exe' helpdesk@raltetia.example someone@client.test '$run/example.txt'"
+    ls "$MAIL_OUT" ;;
+  *) echo "usage: $0 EmailAgent|SydaNo|005|006" >&2; exit 2 ;;
 esac

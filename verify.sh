@@ -9,10 +9,13 @@ if [ -z "$DISPLAY" ]; then
   Xvfb :97 -screen 0 1280x1024x24 >/dev/null 2>&1 &
   xvfb=$!
   export DISPLAY=:97
+  for i in $(seq 50); do [ -e /tmp/.X11-unix/X97 ] && break; sleep 0.2; done
 fi
 dotnet build All.slnx
 top=$PWD run=$PWD/.run/test
 source scripts/services.sh
 export PATH=$top/stubs/bin:$PATH
-# The programs reach the stand-ins through a private hosts file.
-unshare -m sh -c "mount --bind '$top/stubs/hosts' /etc/hosts && dotnet test All.slnx --no-build"
+# The programs reach the stand-ins through a private hosts file; one test host at a time opens
+# the display.
+unshare -m sh -c "mount --bind '$top/stubs/hosts' /etc/hosts && status=0 &&
+  for p in tests/*/*proj; do dotnet test \"\$p\" --no-build || status=1; done; exit \$status"

@@ -3,9 +3,20 @@
 Public Module Desk
     Public Root As String
     Public Messages As New List(Of String)
+    Private Settings As Specialized.NameValueCollection
 
     Public Sub Reset()
-        Module1.LoadSettings()
+        ' Mono's first HttpClient in the test host reloads the configuration without the test's
+        ' appSettings, so they are kept from the first start and given to the program again.
+        If Settings Is Nothing Then
+            Settings = New Specialized.NameValueCollection(Configuration.ConfigurationManager.AppSettings)
+            Module1.LoadSettings()
+            Dim signIn = GraphAPIEmailer.GraphAPIEmailer.LogMessages
+        End If
+        For Each key In Settings.AllKeys
+            Dim field = GetType(Module1).GetField(key)
+            If field IsNot Nothing Then field.SetValue(Nothing, Convert.ChangeType(Settings(key), field.FieldType))
+        Next
         ' The test host's application base has no trailing separator, so the program's
         ' BaseDirectory & "config.ddp" names a file beside the test folder.
         Dim appBase = AppDomain.CurrentDomain.BaseDirectory
