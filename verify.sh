@@ -6,10 +6,11 @@ cd "$(dirname "$0")"
 bash scripts/install.sh
 export MONO_IOMAP=all
 if [ -z "$DISPLAY" ]; then
-  Xvfb :97 -screen 0 1280x1024x24 >/dev/null 2>&1 &
+  mkdir -p .run && rm -f .run/display
+  Xvfb -displayfd 3 -screen 0 1280x1024x24 3>.run/display >/dev/null 2>&1 &
   xvfb=$!
-  export DISPLAY=:97
-  for i in $(seq 50); do [ -e /tmp/.X11-unix/X97 ] && break; sleep 0.2; done
+  for i in $(seq 50); do [ -s .run/display ] && break; sleep 0.2; done
+  export DISPLAY=:$(cat .run/display)
 fi
 dotnet build All.slnx
 top=$PWD run=$PWD/.run/test
