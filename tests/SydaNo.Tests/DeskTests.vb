@@ -94,6 +94,7 @@ Public Class DeskTests
 
     <Fact>
     Public Sub SignWithoutReturnLogsTheJobAndClearsTheTypistsJob()
+        InsertIntoDB(DPInstructionsConnection, "CheckedJobs", "4026331 , 3")
         Dim main = StartDesk()
         Answering(Sub() main.btnReturnJob.PerformClick())
         Dim returnForm = OpenForm(Of RalteTia_Plus.frmReturnJob)()
@@ -103,6 +104,8 @@ Public Class DeskTests
         Assert.Equal(2L, Scalar(WinscribeConnection, "SELECT COUNT(*) FROM joblog WHERE JL_JOBNO = 4026331"))
         Assert.Equal(11L, Scalar(WinscribeConnection, "SELECT J_STATUS FROM job WHERE J_JNUMBER = 4026331"))
         Assert.NotNull(Scalar(WinscribeConnection, "SELECT J_CODATE FROM job WHERE J_JNUMBER = 4026331"))
+        Assert.Equal(3L, Scalar(WinscribeConnection, "SELECT J_TRANS FROM job WHERE J_JNUMBER = 4026331"))
+        Assert.Equal(0L, Scalar(DPInstructionsConnection, "SELECT COUNT(*) FROM CheckedJobs"))
         Assert.False(File.Exists(EmailPath & "4026331.txt"))
     End Sub
 
