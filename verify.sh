@@ -5,13 +5,8 @@ set -eo pipefail
 cd "$(dirname "$0")"
 bash scripts/install.sh
 export MONO_IOMAP=all
-if [ -z "$DISPLAY" ]; then
-  mkdir -p .run && rm -f .run/display
-  Xvfb -displayfd 3 -screen 0 1280x1024x24 3>.run/display >/dev/null 2>&1 &
-  xvfb=$!
-  for i in $(seq 50); do [ -s .run/display ] && break; sleep 0.2; done
-  export DISPLAY=:$(cat .run/display)
-fi
+# Without a display, the whole run goes under Xvfb (xvfb-run waits until it is ready).
+[ -n "$DISPLAY" ] || exec xvfb-run -a -s "-screen 0 1280x1024x24" bash "$PWD/verify.sh"
 dotnet build All.slnx
 top=$PWD run=$PWD/.run/test
 source scripts/services.sh

@@ -4,7 +4,7 @@ top=${top:-$PWD}
 data=$top/004_SydaNo/data
 mkdir -p "$run/mysql" "$run/sql"
 pids=""
-trap 'kill $pids $xvfb 2>/dev/null' EXIT INT TERM
+trap 'kill $pids 2>/dev/null' EXIT INT TERM
 if [ ! -d "$run/mysql/mysql" ]; then
   mariadb-install-db --no-defaults --datadir="$run/mysql" --user=root --auth-root-authentication-method=normal >/dev/null
 fi
