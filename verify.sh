@@ -6,7 +6,10 @@ cd "$(dirname "$0")"
 bash scripts/install.sh
 export MONO_IOMAP=all
 # Without a display, the whole run goes under Xvfb (xvfb-run waits until it is ready).
-[ -n "$DISPLAY" ] || mkdir -p .run && exec xvfb-run -a -e .run/xvfb.log -s "-screen 0 1280x1024x24" bash "$PWD/verify.sh"
+if [ -z "$DISPLAY" ]; then
+  mkdir -p .run
+  exec xvfb-run -a -e .run/xvfb.log -s "-screen 0 1280x1024x24" bash "$PWD/verify.sh"
+fi
 dotnet build All.slnx
 top=$PWD run=$PWD/.run/test
 source scripts/services.sh
