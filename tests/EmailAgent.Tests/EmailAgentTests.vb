@@ -8,6 +8,10 @@ Public Class EmailAgentTests
     Private ReadOnly root As String = Path.Combine(Path.GetTempPath(), "agent-" & Guid.NewGuid().ToString("N"))
     Private ReadOnly form As New frmPollForEMail
 
+    Shared Sub New()
+        WaitForDisplay()
+    End Sub
+
     Public Sub New()
         Environment.SetEnvironmentVariable("OUTLOOK_MAILBOX", Path.Combine(root, "Mailbox"))
         Directory.CreateDirectory(Path.Combine(root, "Mailbox", "Inbox", "Winscribe Pool"))

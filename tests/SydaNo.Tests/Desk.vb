@@ -6,9 +6,10 @@ Public Module Desk
     Private Settings As Specialized.NameValueCollection
 
     Public Sub Reset()
-        ' Mono's first HttpClient in the test host reloads the configuration without the test's
-        ' appSettings, so they are kept from the first start and given to the program again.
         If Settings Is Nothing Then
+            WaitForDisplay()
+            ' Mono's first HttpClient in the test host reloads the configuration without the
+            ' test's appSettings, so they are kept from the first start and given again.
             Settings = New Specialized.NameValueCollection(Configuration.ConfigurationManager.AppSettings)
             Module1.LoadSettings()
             Dim signIn = GraphAPIEmailer.GraphAPIEmailer.LogMessages
