@@ -14,6 +14,11 @@ Public Class DeskTests
         Return main
     End Function
 
+    Private Function OpenReturnForm(main As frmDictationJob) As RalteTia_Plus.frmReturnJob
+        Answering(Sub() main.btnReturnJob.PerformClick())
+        Return OpenForm(Of RalteTia_Plus.frmReturnJob)()
+    End Function
+
     <Fact>
     Public Sub StartLoadsTheTypistsCurrentJob()
         Dim main = StartDesk()
@@ -42,8 +47,7 @@ Public Class DeskTests
         Dim main = StartDesk()
         File.WriteAllText(Root & "4026331_letter.docx", "doc")
         main.lstFiles.Items.Add(WindowsPath("4026331_letter.docx"))
-        Answering(Sub() main.btnReturnJob.PerformClick())
-        Dim returnForm = OpenForm(Of RalteTia_Plus.frmReturnJob)()
+        Dim returnForm = OpenReturnForm(main)
         Assert.False(main.btnStartJob.Enabled)
         Assert.Equal("URGENT TYPING COMPLETE Winscribe job 4026331 - letter to client", returnForm.txtSubject.Text)
         Assert.Equal("There is 1 attachment with this email.", returnForm.lblAttachCount.Text)
@@ -64,8 +68,7 @@ Public Class DeskTests
     Public Sub AnAttachmentOfAnotherJobIsRefused()
         Dim main = StartDesk()
         main.lstFiles.Items.Add(WindowsPath("4026332_other.docx"))
-        Answering(Sub() main.btnReturnJob.PerformClick())
-        Answering(Sub() OpenForm(Of RalteTia_Plus.frmReturnJob)().btnSend.PerformClick())
+        Answering(Sub() OpenReturnForm(main).btnSend.PerformClick())
         Assert.NotNull(OpenForm(Of frmWrongDoc)())
         Assert.False(File.Exists(EmailPath & "4026331.txt"))
     End Sub
@@ -74,8 +77,7 @@ Public Class DeskTests
     Public Sub InCaseReturnStopsAtTheLicenceRefusalAndStillRecordsTheReturn()
         Dim main = StartDesk()
         DictationSystem = "In-Case"
-        Answering(Sub() main.btnReturnJob.PerformClick())
-        Answering(Sub() OpenForm(Of RalteTia_Plus.frmReturnJob)().btnSend.PerformClick())
+        Answering(Sub() OpenReturnForm(main).btnSend.PerformClick())
         Assert.Contains(Messages, Function(m) m.Contains("not unlocked"))
         Assert.Equal(4026331L, Scalar(DPInstructionsConnection, "SELECT JobNumber FROM ReturnedJobs"))
     End Sub
@@ -83,8 +85,7 @@ Public Class DeskTests
     <Fact>
     Public Sub ClarifyAndCancelLeaveTheJobOpen()
         Dim main = StartDesk()
-        Answering(Sub() main.btnReturnJob.PerformClick())
-        Dim returnForm = OpenForm(Of RalteTia_Plus.frmReturnJob)()
+        Dim returnForm = OpenReturnForm(main)
         returnForm.btnClarify.PerformClick()
         Assert.StartsWith("I would be grateful", returnForm.txtBody.Text)
         returnForm.btnCancel.PerformClick()
@@ -96,8 +97,7 @@ Public Class DeskTests
     Public Sub SignWithoutReturnLogsTheJobAndClearsTheTypistsJob()
         InsertIntoDB(DPInstructionsConnection, "CheckedJobs", "4026331 , 3")
         Dim main = StartDesk()
-        Answering(Sub() main.btnReturnJob.PerformClick())
-        Dim returnForm = OpenForm(Of RalteTia_Plus.frmReturnJob)()
+        Dim returnForm = OpenReturnForm(main)
         returnForm.chkSignNoReturn.Checked = True
         Answering(Sub() returnForm.btnSend.PerformClick())
         Assert.Equal(0L, Scalar(DPInstructionsConnection, "SELECT CurrentJobID FROM TypistJobMap WHERE TypistID = 7"))
@@ -144,8 +144,7 @@ Public Class DeskTests
     Public Sub ReturnNoticesGoThroughGraph()
         Dim main = StartDesk()
         DPSPath = Root & "missing/"
-        Answering(Sub() main.btnReturnJob.PerformClick())
-        Dim returnForm = OpenForm(Of RalteTia_Plus.frmReturnJob)()
+        Dim returnForm = OpenReturnForm(main)
         returnForm.txtTo.Text = "new.author@client.example"
         returnForm.chkSpire.Checked = True
         Answering(Sub() returnForm.btnSend.PerformClick())
@@ -158,8 +157,7 @@ Public Class DeskTests
     Public Sub BigHandV2CallsTheMiddlewareWithTheJobsIds()
         Dim main = StartDesk()
         DictationSystem = "BigHand V2"
-        Answering(Sub() main.btnReturnJob.PerformClick())
-        Answering(Sub() OpenForm(Of RalteTia_Plus.frmReturnJob)().btnSend.PerformClick())
+        Answering(Sub() OpenReturnForm(main).btnSend.PerformClick())
         Assert.Equal("itemId=bh-item-77" & vbLf & "option=Complete" & vbLf & "clientName=Example Law" & vbLf & "Etag=""etag-77""" & vbLf, WaitForMail("bighand", "bh-item-77"))
     End Sub
 
