@@ -5,13 +5,12 @@ cd "$(dirname "$0")"
 top=$PWD
 bash scripts/install.sh
 dotnet build All.slnx
-export MONO_IOMAP=all
 run=$top/.run
 mkdir -p "$run/EmailSource"
 case "$1" in
   EmailAgent)
     [ -d "$run/Mailbox" ] || cp -r 001_EmailAgent/sample/Mailbox "$run/"
-    export OUTLOOK_MAILBOX=$run/Mailbox
+    export OUTLOOK_MAILBOX=$run/Mailbox MONO_IOMAP=all
     cd "$run" && mono "$top/001_EmailAgent/src/bin/Debug/net48/EmailAgent.exe" ;;
   SydaNo)
     source scripts/services.sh

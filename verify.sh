@@ -4,7 +4,6 @@
 set -eo pipefail
 cd "$(dirname "$0")"
 bash scripts/install.sh
-export MONO_IOMAP=all
 # Without a display, the whole run goes under Xvfb (xvfb-run waits until it is ready).
 if [ -z "$DISPLAY" ]; then
   mkdir -p .run
@@ -14,7 +13,11 @@ dotnet build All.slnx
 top=$PWD run=$PWD/.run/test
 source scripts/services.sh
 export PATH=$top/stubs/bin:$PATH
-# The programs reach the stand-ins through a private hosts file; one test host at a time opens
-# the display.
-unshare -m sh -c "mount --bind '$top/stubs/hosts' /etc/hosts && status=0 &&
-  for p in tests/*/*proj; do dotnet test \"\$p\" --no-build || status=1; done; exit \$status"
+# The programs reach the stand-ins through a private hosts file, SydaNo's share rule needs an
+# 8-character workstation name, and EmailAgent joins its paths with backslashes (MONO_IOMAP);
+# one test host at a time opens the display.
+unshare -mu sh -c "mount --bind '$top/stubs/hosts' /etc/hosts && hostname DDSDRV01 && status=0 &&
+  for p in tests/*/*proj; do
+    case \$p in *EmailAgent*) export MONO_IOMAP=all ;; *) unset MONO_IOMAP ;; esac
+    dotnet test \"\$p\" --no-build || status=1
+  done; exit \$status"

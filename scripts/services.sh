@@ -17,7 +17,7 @@ cat "$data/DDP.sql" "$data/sample-DDP.sql" | mariadb --no-defaults -uroot --sock
 mariadb --no-defaults -uroot --socket="$run/mysql.sock" -e "CREATE USER IF NOT EXISTS 'ddp'@'localhost'; GRANT ALL ON \`PUBLIC\`.* TO 'ddp'@'localhost';"
 cat > "$run/odbc.ini" <<INI
 [DDP]
-Driver = /usr/lib/x86_64-linux-gnu/odbc/libmaodbc.so
+Driver = MariaDB Unicode
 Server = 127.0.0.1
 Port = 3307
 Database = PUBLIC
@@ -32,6 +32,13 @@ done
 dotnet "$top/stubs/SqlServer/bin/Debug/net10.0/SqlServer.dll" 14330 "$run/sql" >"$run/sqlserver.log" 2>&1 &
 pids="$pids $!"
 export SAMPLE_DATA=$data
+# SydaNo runs under the workstation name DDSDRV01; a private X authority file whose display
+# cookie holds for any host name keeps the display open to it.
+cookie=$(xauth nlist "$DISPLAY" 2>/dev/null | sed 's/^..../ffff/')
+if [ -n "$cookie" ]; then
+  echo "$cookie" | xauth -q -f "$run/Xauthority" nmerge -
+  export XAUTHORITY=$run/Xauthority
+fi
 # Office 365 / Graph / BigHand stand-in: a CA and a server certificate for the mail hosts, which
 # Mono trusts through a private XDG_CONFIG_HOME; mail lands in $run/mail.
 if [ ! -f "$run/server.pfx" ]; then

@@ -73,13 +73,6 @@ Public Module Desk
     End Function
 
     ''' <summary>
-    ''' The program splits file names at backslashes, as a Windows file dialog gives them.
-    ''' </summary>
-    Public Function WindowsPath(name As String) As String
-        Return (Root & name).Replace("/", "\")
-    End Function
-
-    ''' <summary>
     ''' Waits for the mail stand-in to write a mail of this kind (smtp, graph, bighand) holding
     ''' the text, and returns its content.
     ''' </summary>

@@ -45,19 +45,21 @@ Public Class DeskTests
     <Fact>
     Public Sub SendQueuesTheReturnEmailAndSignsTheJobOff()
         Dim main = StartDesk()
-        File.WriteAllText(Root & "4026331_letter.docx", "doc")
-        main.lstFiles.Items.Add(WindowsPath("4026331_letter.docx"))
+        For Each name In {"4026331_letter.docx", "4026331_annex.pdf"}
+            File.WriteAllText(Root & name, "doc")
+            main.lstFiles.Items.Add(Root & name)
+        Next
         Dim returnForm = OpenReturnForm(main)
         Assert.False(main.btnStartJob.Enabled)
         Assert.Equal("URGENT TYPING COMPLETE Winscribe job 4026331 - letter to client", returnForm.txtSubject.Text)
-        Assert.Equal("There is 1 attachment with this email.", returnForm.lblAttachCount.Text)
+        Assert.Equal("There are 2 attachments with this email.", returnForm.lblAttachCount.Text)
         Answering(Sub() returnForm.btnSend.PerformClick())
 
         Dim mail = File.ReadAllLines(EmailPath & "4026331.txt")
         Assert.Equal("To: author@client.example", mail(0))
         Assert.Equal("CC: partner@client.example", mail(1))
         Assert.Equal("Subject: URGENT TYPING COMPLETE Winscribe job 4026331 - letter to client", mail(2))
-        Assert.Equal("Attachments: " & WindowsPath("4026331_letter.docx"), mail(3))
+        Assert.Equal("Attachments: " & Root & "4026331_letter.docx¬" & Root & "4026331_annex.pdf", mail(3))
         Assert.StartsWith("Body: <html>", mail(4))
         Assert.Equal(4026331L, Scalar(DPInstructionsConnection, "SELECT JobNumber FROM ReturnedJobs"))
         Assert.Contains("<UniqueId>DPS-4026331</UniqueId>", File.ReadAllText(DPSPath & "DPS-4026331.xml"))
@@ -65,9 +67,18 @@ Public Class DeskTests
     End Sub
 
     <Fact>
+    Public Sub StartJobMakesTheDepartmentsOutgoingFolder()
+        Dim main = StartDesk()
+        Environment.CurrentDirectory = Root
+        Answering(Sub() main.btnStartJob.PerformClick())
+        Assert.True(Directory.Exists(Root & "A:\50\Outgoing"))
+        Assert.True(main.Visible)
+    End Sub
+
+    <Fact>
     Public Sub AnAttachmentOfAnotherJobIsRefused()
         Dim main = StartDesk()
-        main.lstFiles.Items.Add(WindowsPath("4026332_other.docx"))
+        main.lstFiles.Items.Add(Root & "4026332_other.docx")
         Answering(Sub() OpenReturnForm(main).btnSend.PerformClick())
         Assert.NotNull(OpenForm(Of frmWrongDoc)())
         Assert.False(File.Exists(EmailPath & "4026331.txt"))
@@ -120,7 +131,7 @@ Public Class DeskTests
         helpdesk.GetType().GetMethod("lnkUnclears_LinkClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(helpdesk, {Nothing, Nothing})
         Assert.EndsWith("Unclears", helpdesk.txtQuery.Text)
         File.WriteAllText(Root & "4026331_letter.docx", "doc")
-        helpdesk.lstFiles.Items.Add(WindowsPath("4026331_letter.docx"))
+        helpdesk.lstFiles.Items.Add(Root & "4026331_letter.docx")
         Answering(Sub() helpdesk.btnSend.PerformClick())
         Assert.Equal(5L, Scalar(WinscribeConnection, "SELECT J_STATUS FROM job WHERE J_JNUMBER = 4026331"))
         Assert.Equal(145L, Scalar(WinscribeConnection, "SELECT J_TGROUP FROM job WHERE J_JNUMBER = 4026331"))
@@ -211,6 +222,7 @@ Public Class DeskTests
         UpdateJobReturnDate(4026331, New Date(2026, 12, 15, 10, 30, 0))
         Assert.Equal("2026-12-15 10:30:00.000", Scalar(WinscribeConnection, "SELECT J_CODATE FROM job"))
         InsertIntoOrphanQuery(DPInstructionsConnection, "ReturnedJobs", 4026331)
+        Assert.InRange(CDate(Scalar(DPInstructionsConnection, "SELECT ReturnedDate FROM ReturnedJobs")), Now.AddMinutes(-1), Now)
         DeleteFromDPInstructions("ReturnedJobs", "JobNumber", 4026331)
         Assert.Equal(0L, Scalar(DPInstructionsConnection, "SELECT COUNT(*) FROM ReturnedJobs"))
         Assert.Throws(Of SqlException)(Sub() SelectIntQuery(WinscribeConnection, "nojob", "x", "y", "1"))

@@ -564,7 +564,7 @@ Public Class frmReturnJob
 
                     ''Remove path from name
 
-                    LastPosOfSlash = InStrRev(file_name, "\") + 1
+                    LastPosOfSlash = InStrRev(file_name, Path.DirectorySeparatorChar) + 1
                     LocalTempFile = Mid(file_name, LastPosOfSlash)
 
                     ' The file name must start with the seven-character job number, as in

@@ -275,7 +275,7 @@ Module Module1
         Dim cmd As SqlCommand = sqlConnect.CreateCommand
         Dim sqlReader As SqlDataReader
         Dim strDatenow As String
-        strDatenow = DateTime.Now.ToString("yyyy-MM-dd hh:mm:ss")
+        strDatenow = DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss")
         cmd.CommandText = "INSERT INTO " & Table & " VALUES (" & JobNumberColumn & ",'" & strDatenow & "')"
         sqlConnect.Open()
         sqlReader = cmd.ExecuteReader()

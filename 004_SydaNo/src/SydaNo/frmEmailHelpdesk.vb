@@ -129,9 +129,9 @@ Public Class frmEmailHelpdesk
         For Each ItemInList In lstFiles.Items
             Try
                 Dim element = ItemInList.ToString
-                ' InStrRev gives the position of the last backslash, or 0 if there is none. Adding
-                ' 1 starts Mid just after it, so a path with no backslash is kept whole.
-                LastPosOfSlash = InStrRev(element, "\") + 1
+                ' InStrRev gives the position of the last separator, or 0 if there is none. Adding
+                ' 1 starts Mid just after it, so a path with no separator is kept whole.
+                LastPosOfSlash = InStrRev(element, Path.DirectorySeparatorChar) + 1
                 LocalTempFile = Mid$(element, LastPosOfSlash)
                 Try
                     ' File.Copy does not overwrite, so if the Temp folder already holds a file of
