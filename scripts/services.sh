@@ -36,7 +36,7 @@ export SAMPLE_DATA=$data
 # cookie holds for any host name keeps the display open to it.
 cookie=$(xauth nlist "$DISPLAY" 2>/dev/null | sed 's/^..../ffff/')
 if [ -n "$cookie" ]; then
-  echo "$cookie" | xauth -q -f "$run/Xauthority" nmerge -
+  echo "$cookie" | xauth -q -f "$run/Xauthority" nmerge - 2>/dev/null
   export XAUTHORITY=$run/Xauthority
 fi
 # Office 365 / Graph / BigHand stand-in: a CA and a server certificate for the mail hosts, which
