@@ -14,7 +14,7 @@ case "$1" in
     cd "$run" && mono "$top/001_EmailAgent/src/bin/Debug/net48/EmailAgent.exe" ;;
   SydaNo)
     source scripts/services.sh
-    mkdir -p "$run/LocalTemp/Temp" "$run/SRDocs" "$run/SignOff/"{BigHand,DPS,Advanced,Crescendo,Winscribe}
+    mkdir -p "$run/LocalTemp" "$run/SRDocs" "$run/SignOff/"{BigHand,DPS,Advanced,Crescendo,Winscribe}
     cp -r 004_SydaNo/data/Templates "$run/"
     export PATH=$top/stubs/bin:$PATH
     # A private hosts file points the mail hosts at the stand-ins; the main screen derives the

@@ -36,7 +36,7 @@ Public Module Desk
         EmailPath = Root & "Email/"
         LocalTempFolder = Root
         DPSPath = Root & "DPS/" : BHInteropPath = Root & "BH/" : ADDPath = Root & "ADD/" : CrescendoPath = Root & "Cres/"
-        For Each folder In {EmailPath, Root & "Temp", DPSPath, BHInteropPath, ADDPath, CrescendoPath}
+        For Each folder In {EmailPath, DPSPath, BHInteropPath, ADDPath, CrescendoPath}
             Directory.CreateDirectory(folder)
         Next
         Messages.Clear()
