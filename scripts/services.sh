@@ -34,7 +34,7 @@ pids="$pids $!"
 export SAMPLE_DATA=$data
 # SydaNo runs under the workstation name DDSDRV01; a private X authority file whose display
 # cookie holds for any host name keeps the display open to it.
-cookie=$(xauth nlist "$DISPLAY" 2>/dev/null | sed 's/^..../ffff/')
+[ -z "$DISPLAY" ] || cookie=$(xauth nlist "$DISPLAY" 2>/dev/null | sed 's/^..../ffff/')
 if [ -n "$cookie" ]; then
   echo "$cookie" | xauth -q -f "$run/Xauthority" nmerge - 2>/dev/null
   export XAUTHORITY=$run/Xauthority
