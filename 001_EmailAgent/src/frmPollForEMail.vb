@@ -40,7 +40,7 @@ Partial Public Class frmPollForEMail
                     Dim fileName As String
                     Dim retval As Integer
                     Dim filePath As String
-                    Dim LogText As String
+                    Dim LogText As String = ""
 
                     EmailDateTimeString = EmailText(NewMail.CreationTime)
                     ' Step 1: Discover all Winscribe incoming emails by identifying the originating sender
@@ -55,6 +55,7 @@ Partial Public Class frmPollForEMail
                     retval = CreateTextFile(filePath, NewMail.Body, EmailDateTimeString)
                     ' Write a entry into the log file
                     LogText = LogText & " - Creating a text file with the origninal text: " + filePath
+                    WriteToLogAsync(LogText, False)
                     ' Step 4 BreakApart the Email body and extact Job Number, Address, No of Clients , Sender and Reciever and write to  the  text file original, own it under the forename.
                     ErrorText = ErrorText + " - " & BreakApartMailBody(retval, NewMail.Body, EmailDateTimeString, Text)
                     ' NOTE the BreakApartMailBody will not return a valid return code if the email is not formatted correctly. 
