@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Configuration;
 using System.IO;
 using System.Threading.Tasks;
 using Azure.Identity;
@@ -27,10 +28,10 @@ namespace GraphAPIEmailer
             messages = null;            
         }
 
-        // Azure
-        private const string tenantId = "tenant-id";
-        private const string clientId = "client_id";
-        private const string clientSecret = "client_secret";
+        // Azure: the app's credentials come from the exe's appSettings
+        private static readonly string tenantId = ConfigurationManager.AppSettings["TenantId"];
+        private static readonly string clientId = ConfigurationManager.AppSettings["ClientId"];
+        private static readonly string clientSecret = ConfigurationManager.AppSettings["ClientSecret"];
 
         // recipientList can consist of e-mails and display names, out of which the later ones won't be showed,
         // in case they are not in AD and sent from inside of the org, it will take the display name as e-mail.
@@ -210,6 +211,7 @@ namespace GraphAPIEmailer
                         OdataType = item.odataQualified,
                         ContentType = item.odataMediaContentType,
                         ContentBytes = item.contentBytes,
+                        Size = item.contentBytes.Length,
                         Name = Path.GetFileName(attachment),
                     };
 
@@ -291,6 +293,7 @@ namespace GraphAPIEmailer
                         // Two messages are fetched but only the newest is examined. An empty
                         // folder throws on Value[0], which is caught below and yields 0.
                         requestConfiguration.QueryParameters.Top = 2;
+                        requestConfiguration.QueryParameters.Expand = new[] { "attachments" };
                     });
                 }
                 else
@@ -298,6 +301,7 @@ namespace GraphAPIEmailer
                     mailList = await graphClient.Users[userEmail].MailFolders[folderId].Messages.GetAsync((requestConfiguration) =>
                     {
                         requestConfiguration.QueryParameters.Top = 2;
+                        requestConfiguration.QueryParameters.Expand = new[] { "attachments" };
                     });
                 }
 
@@ -362,9 +366,9 @@ namespace GraphAPIEmailer
             //It includes: The local part (before the @ symbol) can contain alphanumeric characters 
             //(both uppercase and lowercase), as well as special characters like periods (.), percent signs (%), 
             //plus signs (+), underscores (_), and hyphens (-)...
-            var pattern = @"\b[a-zA-Z0-9._%+-]+@[a-zA-Z0-9.-]+\.[a-zA-Z]{2,6}\b";
-            // Matches the first address-like token only, with a top-level domain of 2 to 6
-            // letters. A longer TLD is cut short by the pattern.
+            var pattern = @"\b[a-zA-Z0-9._%+-]+@[a-zA-Z0-9.-]+\.[a-zA-Z]{2,}\b";
+            // Matches the first address-like token only, with a top-level domain of at least 2
+            // letters.
             var match = System.Text.RegularExpressions.Regex.Match(input, pattern);
             var email = match.Success ? match.Value : "";
             return email;
