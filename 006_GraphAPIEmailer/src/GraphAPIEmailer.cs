@@ -30,7 +30,7 @@ namespace GraphAPIEmailer {
 
         /// <summary>
         /// Runs once, on first use of the class. Any failure is caught and recorded, leaving
-        /// _graphClient null, so later SendMail calls skip the send yet still return 0.
+        /// _graphClient null, so later SendMail calls skip the send and return -1.
         /// </summary>
         static GraphAPIEmailer()
         {
@@ -165,6 +165,10 @@ namespace GraphAPIEmailer {
                 {
                     _logMessages.Add("Sending Email Request");
                     await _graphClient.Users[sendFrom].SendMail.PostAsync(apiRequest);
+                }
+                else
+                {
+                    throw new InvalidOperationException("GraphAPI Client is not initialised");
                 }
 
                 _logMessages.Add("Completing Email Request");

@@ -30,4 +30,14 @@ public class SendMailTests
         Assert.Contains("Erroring SendMail", Emailer.LogMessages);
         Assert.Equal(-1, await Emailer.SendMail("Subject", "HTML", "x", "helpdesk@raltetia.example", To("a@client.example"), null, To("/no/such/file.docx")));
     }
+
+    [Fact]
+    public void WithoutItsCredentialsTheSendIsNotReportedAsDone()
+    {
+        // A domain whose configuration holds no Azure settings: the client cannot be built.
+        var domain = AppDomain.CreateDomain("no credentials", null, new AppDomainSetup { ApplicationBase = AppDomain.CurrentDomain.BaseDirectory, ConfigurationFile = "none.config" });
+        domain.DoCallBack(() => AppDomain.CurrentDomain.SetData("code", Emailer.SendMail("S", "HTML", "x", "helpdesk@raltetia.example", To("a@client.example")).Result));
+        Assert.Equal(-1, domain.GetData("code"));
+        AppDomain.Unload(domain);
+    }
 }
