@@ -18,7 +18,7 @@ case "$1" in
     cp -r 004_SydaNo/data/Templates "$run/"
     export PATH=$top/stubs/bin:$PATH
     # A private hosts file points the mail hosts at the stand-ins; the main screen derives the
-    # workstation's share from its name, which must have 8 characters.
+    # workstation's share from its name, here a typing desk's DDSDRVnn.
     cd "$run" && unshare -mu sh -c "mount --bind '$top/stubs/hosts' /etc/hosts && hostname DDSDRV01 && mono '$top/004_SydaNo/src/bin/Debug/net48/SydaNo.exe'" ;;
   005|006)
     # The GraphAPIEmailer example of that part sends one mail with one attachment.

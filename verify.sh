@@ -13,10 +13,10 @@ dotnet build All.slnx
 top=$PWD run=$PWD/.run/test
 source scripts/services.sh
 export PATH=$top/stubs/bin:$PATH
-# The programs reach the stand-ins through a private hosts file, SydaNo's share rule needs an
-# 8-character workstation name, and EmailAgent joins its paths with backslashes (MONO_IOMAP);
-# one test host at a time opens the display.
-unshare -mu sh -c "mount --bind '$top/stubs/hosts' /etc/hosts && hostname DDSDRV01 && status=0 &&
+# The programs reach the stand-ins through a private hosts file, SydaNo's tests run under a
+# workstation name shorter than the typing desks' DDSDRVnn, and EmailAgent joins its paths with
+# backslashes (MONO_IOMAP); one test host at a time opens the display.
+unshare -mu sh -c "mount --bind '$top/stubs/hosts' /etc/hosts && hostname DESK1 && status=0 &&
   for p in tests/*/*proj; do
     case \$p in *EmailAgent*) export MONO_IOMAP=all ;; *) unset MONO_IOMAP ;; esac
     dotnet test \"\$p\" --no-build || status=1

@@ -32,7 +32,7 @@ done
 dotnet "$top/stubs/SqlServer/bin/Debug/net10.0/SqlServer.dll" 14330 "$run/sql" >"$run/sqlserver.log" 2>&1 &
 pids="$pids $!"
 export SAMPLE_DATA=$data
-# SydaNo runs under the workstation name DDSDRV01; a private X authority file whose display
+# SydaNo runs under its own workstation name; a private X authority file whose display
 # cookie holds for any host name keeps the display open to it.
 [ -z "$DISPLAY" ] || cookie=$(xauth nlist "$DISPLAY" 2>/dev/null | sed 's/^..../ffff/')
 if [ -n "$cookie" ]; then

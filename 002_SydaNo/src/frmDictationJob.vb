@@ -126,16 +126,17 @@ Public Class frmDictationJob
         Dim dataRow As DataRow = dataTable.Rows(0)
 
     End Sub
-    Public Sub validateEmailAddresses(emailAddress As String)
+    Public Function validateEmailAddresses(emailAddress As String) As Boolean
         Dim email As New EmailAddressAttribute
 
         If Not email.IsValid(txtEmail.Text) Then
-            MessageBox.Show("The Author's email address appears to be incorrect. Do you want to stop the process and edit the email address (Yes) or continue without notification (No)", "Potential Incorrect Email Address Found", MessageBoxButtons.YesNo)
+            Return MessageBox.Show("The Author's email address appears to be incorrect. Do you want to stop the process and edit the email address (Yes) or continue without notification (No)", "Potential Incorrect Email Address Found", MessageBoxButtons.YesNo) <> DialogResult.Yes
         End If
-    End Sub
+        Return True
+    End Function
 
     Public Sub btnStartJob_Click(sender As Object, e As EventArgs) Handles btnStartJob.Click
-        validateEmailAddresses(txtEmail.Text)
+        If Not validateEmailAddresses(txtEmail.Text) Then Exit Sub
 
         Dim TypistID As String
         Dim cnt As New OdbcConnection(connectionString)
@@ -161,7 +162,7 @@ Public Class frmDictationJob
         ' These values stay as they are when the queue query returns no row.
         Dim AuthorEmail As String = "Development"
         Dim DepartmentID As String
-        TypistID = "Development"
+        If TypistID Is Nothing Then TypistID = "Development"
         Dim Department As String
         Dim AuthorName As String
         ' Get Job Information from Typing Queue
@@ -181,6 +182,7 @@ Public Class frmDictationJob
             End While
         Catch ex As Exception
             ResetForm()
+            Exit Sub
         Finally
             cnt1.Close()
         End Try
@@ -189,11 +191,11 @@ Public Class frmDictationJob
         Dim UNCPathPrefix As String
 
         ' workout UNC Path
-        Dim oPC As String = Environment.MachineName.Substring(0, 6)
+        Dim oPC As String = Strings.Left(Environment.MachineName, 6)
         If oPC = "DDSDRV" Then
             UNCPathPrefix = "\\" + "" + Environment.MachineName + ""
         Else
-            UNCPathPrefix = "\\" + oPC + "drv" + Environment.MachineName.Substring(6, 2)
+            UNCPathPrefix = "\\" + oPC + "drv" + Mid(Environment.MachineName, 7, 2)
         End If
 
         Dim FinishDate As String : FinishDate = System.DateTime.Now.ToString("yyyyMMdd")
@@ -326,7 +328,7 @@ Check2:
     End Sub
 
     ''' <summary>
-    ''' The database steps call this on failure and then carry on, so it only clears the grid and
+    ''' Most database steps call this on failure and then carry on, so it only clears the grid and
     ''' the file list.
     ''' </summary>
     Public Sub ResetForm()
@@ -339,13 +341,13 @@ Check2:
 
         ''' <summary>
         ''' Runs the command in the command shell, which stays open (/K) when permanent, else
-        ''' closes when the command ends (/C).
+        ''' closes when the command ends (/C), and hands back the shell's process.
         ''' </summary>
-        Public Shared Sub RunCommandCom(command As String, arguments As String, permanent As Boolean)
+        Public Shared Function RunCommandCom(command As String, arguments As String, permanent As Boolean) As Process
             Dim p As New ProcessStartInfo("cmd.exe", If(permanent, "/K ", "/C ") & command & " " & arguments)
             p.UseShellExecute = False
-            Process.Start(p)
-        End Sub
+            Return Process.Start(p)
+        End Function
 
     End Class
 

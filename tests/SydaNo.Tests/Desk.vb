@@ -46,14 +46,15 @@ Public Module Desk
     End Sub
 
     ''' <summary>
-    ''' Runs the action with a timer that closes each message box it opens, keeping its text.
+    ''' Runs the action with a timer that closes each message box it opens, keeping its text, or
+    ''' gives the answer when one is named.
     ''' </summary>
-    Public Sub Answering(action As Action)
+    Public Sub Answering(action As Action, Optional answer As DialogResult = DialogResult.None)
         Using timer As New Timer With {.Interval = 200}
             AddHandler timer.Tick, Sub()
                                        For Each box In Application.OpenForms.Cast(Of Form).Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
                                            Messages.Add(box.Text & ": " & CStr(box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(box)))
-                                           box.Close()
+                                           If answer = DialogResult.None Then box.Close() Else box.DialogResult = answer
                                        Next
                                    End Sub
             timer.Start()

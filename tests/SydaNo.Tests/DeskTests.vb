@@ -21,6 +21,9 @@ Public Class DeskTests
 
     <Fact>
     Public Sub StartLoadsTheTypistsCurrentJob()
+        ' Another typist has already seen both updates; this typist still gets them.
+        InsertIntoDB(DPInstructionsConnection, "TypistNotifyAuthor", "12, 3")
+        InsertIntoDB(DPInstructionsConnection, "TypistNotifyDept", "50, 3")
         Dim main = StartDesk()
         Assert.Equal("4026331", main.lblJobNumber.Text)
         Assert.Equal("AA", main.lblAuthor.Text)
@@ -30,7 +33,7 @@ Public Class DeskTests
         Assert.Equal("Use UK spelling. Sign letters as Alex Author.", OpenForm(Of frmInstructionPopup)().lblAuthorInstructions.Text)
         Assert.Equal("Alex Author now dictates on the mobile app.", OpenForm(Of frmUpdateAuth)().txtUpdateAuth.Text)
         Assert.Equal("Example Law has a new address.", OpenForm(Of frmUpdateDept)().txtUpdateDept.Text)
-        Assert.Equal(7L, Scalar(DPInstructionsConnection, "SELECT TypistID FROM TypistNotifyAuthor WHERE AuthorID = 12"))
+        Assert.Equal(1L, Scalar(DPInstructionsConnection, "SELECT COUNT(*) FROM TypistNotifyAuthor WHERE AuthorID = 12 AND TypistID = 7"))
     End Sub
 
     <Fact>
@@ -38,8 +41,13 @@ Public Class DeskTests
         StartDesk()
         SRStatus = 1 : JobTypeID = 82 : SRDocFolder = "SRDocs\"
         Environment.SetEnvironmentVariable("CMD_LOG", Root & "cmd.log")
+        ' Another command shell on the machine is left running.
+        File.Copy("/bin/sleep", Root & "cmd")
+        Dim otherShell = Process.Start(Root & "cmd", "30")
         Answering(Sub() OpenForm(Of frmInstructionPopup)().btnNext.PerformClick())
         Assert.Matches("^/K ""?SRDocs.4026331\.docm""? /W$", File.ReadAllText(Root & "cmd.log").Trim())
+        Assert.False(otherShell.HasExited)
+        otherShell.Kill()
     End Sub
 
     <Fact>
@@ -76,12 +84,27 @@ Public Class DeskTests
     End Sub
 
     <Fact>
-    Public Sub AnAttachmentOfAnotherJobIsRefused()
+    Public Sub StartJobStopsWhenTheTypistChoosesToEditAWrongAddress()
+        Dim main = StartDesk()
+        Environment.CurrentDirectory = Root
+        main.txtEmail.Text = "author at client"
+        Answering(Sub() main.btnStartJob.PerformClick(), DialogResult.Yes)
+        Assert.Contains(Messages, Function(m) m.StartsWith("Potential Incorrect Email Address Found"))
+        Assert.False(Directory.Exists(Root & "A:\50\Outgoing"))
+    End Sub
+
+    <Fact>
+    Public Sub AnotherJobsAttachmentOrMappingStopsTheSendBeforeTheSignOff()
+        InsertIntoDB(DPInstructionsConnection, "CheckedJobs", "4026331 , 3")
         Dim main = StartDesk()
         main.lstFiles.Items.Add(Root & "4026332_other.docx")
         Answering(Sub() OpenReturnForm(main).btnSend.PerformClick())
         Assert.NotNull(OpenForm(Of frmWrongDoc)())
+        ' The typist's mapped job has moved on; the return has no attachments.
+        UpdateDatabase("TypistJobMap", "CurrentJobID", "4026332", "TypistID", "7", DPInstructionsConnection)
+        Answering(Sub() OpenReturnForm(main).btnSend.PerformClick())
         Assert.False(File.Exists(EmailPath & "4026331.txt"))
+        Assert.Equal(1L, Scalar(WinscribeConnection, "SELECT COUNT(*) FROM joblog WHERE JL_JOBNO = 4026331"))
     End Sub
 
     <Fact>
@@ -130,14 +153,29 @@ Public Class DeskTests
         helpdesk.rdCheck.Checked = True
         helpdesk.GetType().GetMethod("lnkUnclears_LinkClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(helpdesk, {Nothing, Nothing})
         Assert.EndsWith("Unclears", helpdesk.txtQuery.Text)
-        File.WriteAllText(Root & "4026331_letter.docx", "doc")
+        File.WriteAllText(Root & "4026331_letter.docx", "checked letter")
+        File.WriteAllText(Root & "Temp\4026331_letter.docx", "letter of an earlier send")
         helpdesk.lstFiles.Items.Add(Root & "4026331_letter.docx")
         Answering(Sub() helpdesk.btnSend.PerformClick())
         Assert.Equal(5L, Scalar(WinscribeConnection, "SELECT J_STATUS FROM job WHERE J_JNUMBER = 4026331"))
         Assert.Equal(145L, Scalar(WinscribeConnection, "SELECT J_TGROUP FROM job WHERE J_JNUMBER = 4026331"))
         Assert.Equal(7L, Scalar(DPInstructionsConnection, "SELECT TypistID FROM CheckedJobs WHERE JobNumber = 4026331"))
         Assert.Equal(0L, Scalar(DPInstructionsConnection, "SELECT CurrentJobID FROM TypistJobMap WHERE TypistID = 7"))
-        Assert.Contains("4026331_letter.docx", WaitForMail("smtp", "Job Number: 4026331 Sent for checking"))
+        Assert.Contains(Convert.ToBase64String(Text.Encoding.ASCII.GetBytes("checked letter")), WaitForMail("smtp", "Job Number: 4026331 Sent for checking"))
+    End Sub
+
+    <Fact>
+    Public Sub CheckingWithAnotherJobsDocumentMarksNothing()
+        StartDesk()
+        Answering(Sub() Program.Forms.frmDictationJob.btnEmailHD.PerformClick())
+        Dim helpdesk = OpenForm(Of frmEmailHelpdesk)()
+        helpdesk.rdCheck.Checked = True
+        File.WriteAllText(Root & "4026332_other.docx", "doc")
+        helpdesk.lstFiles.Items.Add(Root & "4026332_other.docx")
+        Answering(Sub() helpdesk.btnSend.PerformClick())
+        Assert.NotNull(OpenForm(Of frmWrongDoc)())
+        Assert.Equal(0L, Scalar(DPInstructionsConnection, "SELECT COUNT(*) FROM CheckedJobs"))
+        Assert.Equal(3L, Scalar(WinscribeConnection, "SELECT J_STATUS FROM job WHERE J_JNUMBER = 4026331"))
     End Sub
 
     <Fact>
@@ -167,9 +205,9 @@ Public Class DeskTests
     <Fact>
     Public Sub BigHandV2CallsTheMiddlewareWithTheJobsIds()
         Dim main = StartDesk()
-        DictationSystem = "BigHand V2"
+        DictationSystem = "BigHand V2" : DepartmentName = "Smith & Jones"
         Answering(Sub() OpenReturnForm(main).btnSend.PerformClick())
-        Assert.Equal("itemId=bh-item-77" & vbLf & "option=Complete" & vbLf & "clientName=Example Law" & vbLf & "Etag=""etag-77""" & vbLf, WaitForMail("bighand", "bh-item-77"))
+        Assert.Equal("itemId=bh-item-77" & vbLf & "option=Complete" & vbLf & "clientName=Smith & Jones" & vbLf & "Etag=""etag-77""" & vbLf, WaitForMail("bighand", "bh-item-77"))
     End Sub
 
     <Theory>
@@ -226,6 +264,11 @@ Public Class DeskTests
         DeleteFromDPInstructions("ReturnedJobs", "JobNumber", 4026331)
         Assert.Equal(0L, Scalar(DPInstructionsConnection, "SELECT COUNT(*) FROM ReturnedJobs"))
         Assert.Throws(Of SqlException)(Sub() SelectIntQuery(WinscribeConnection, "nojob", "x", "y", "1"))
+        SelectBoolQuery(WinscribeConnection, "job", "J_URGENT", "J_JNUMBER", 4026331)
+        Assert.Equal(1, ReturnInteger)
+        ' A catalog without the job table: the update fails.
+        WinscribeConnection = DPInstructionsConnection
+        Assert.Throws(Of SqlException)(Sub() UpdateJobReturnDate(4026331, Now))
     End Sub
 
     <Fact>

@@ -203,6 +203,8 @@ Public Class frmReturnJob
 
                 Case "Winscribe"
                     SignOffFileContents = "<?xml version=""1.0"" encoding=""UTF-8"" standalone=""yes""?>" + vbCrLf + "<VoicepathReturnFile>" + vbCrLf + "<JobID>" & UserField2 & "</JobID>" + vbCrLf + "<Author></Author>" + vbCrLf + "<Completed>" & Date.Now & "</Completed>" + vbCrLf + "<SecretaryNote></SecretaryNote>" + vbCrLf + "<VoicepathDocumentName>" & txtSubject.Text & "</VoicepathDocumentName>" + vbCrLf + "</VoicepathReturnFile>"
+                    SignOffFilePath = WinscribePath & UserField2 & ".xml"
+                    SaveFile(SignOffFilePath, SignOffFileContents)
 
                 Case "DPS"
                     ' Date.Now is formatted by the machine's current culture when joined to text.
@@ -530,9 +532,8 @@ Public Class frmReturnJob
     End Function
 
     ''' <summary>
-    ''' Builds the return e-mail, checks every attachment against the job, and queues the e-mail as
-    ''' a text file. It then reports address changes, signs the job off, and resets the shared
-    ''' state.
+    ''' Checks the job and every attachment, builds the return e-mail, and queues the e-mail as a
+    ''' text file. It then reports address changes, signs the job off, and resets the shared state.
     ''' </summary>
     Private Async Sub NewEmail()
 
@@ -547,13 +548,9 @@ Public Class frmReturnJob
             SendingEmail = True
             EmailSubject = txtSubject.Text
 
-            SetEmailBody()
-
-
-            EmailBody = EmailBodyStr
-
             'Check this job is the right job
             VarifyCorrectJob()
+            If Not JobNumberCheck = JobNumber Then Exit Sub
 
             ' Gather attachment Details
             For Each strFilename In frmDictationJob.lstFiles.Items
@@ -604,6 +601,11 @@ Public Class frmReturnJob
 
                 End Try
             Next
+
+            SetEmailBody()
+
+
+            EmailBody = EmailBodyStr
 
             ' Drops the leading separator. For example, "¬a.doc¬b.doc" becomes "a.doc¬b.doc". With
             ' no attachments, the result is empty.
@@ -688,11 +690,11 @@ Public Class frmReturnJob
                         If DepartmentName = "DD Testing" Then
                             DeptName = "raltetia_test"
                         End If
-                        Dim encodedName As String = HttpUtility.HtmlEncode(DeptName)
+                        Dim encodedName As String = HttpUtility.UrlEncode(DeptName)
 
                         ' %22 is a URL-encoded double quote, so BHEtag "abc" is sent as
                         ' Etag=%22abc%22.
-                        Dim address As String = "http://middleware.example:8080/DorroLinBigHandMiddleware/callback/?itemId=" & BHWorkFLowID & "&option=Complete&clientName=" & DeptName & "&Etag=%22" & BHEtag & "%22"
+                        Dim address As String = "http://middleware.example:8080/DorroLinBigHandMiddleware/callback/?itemId=" & BHWorkFLowID & "&option=Complete&clientName=" & encodedName & "&Etag=%22" & BHEtag & "%22"
 
                         ' Send an asynchronous GET request and await the response
                         Dim response As HttpResponseMessage = client.GetAsync(address).Result
@@ -725,7 +727,8 @@ Public Class frmReturnJob
 
 
         Catch ex As Exception
-            MessageBox.Show("Some other exception")
+            SendErrorEmail(ex.ToString, "EMAIL FAILED TO SEND - WS JOB: " & JobNumber.ToString)
+            MessageBox.Show("Some other exception" & vbCrLf & vbCrLf & "Error Detail:  " & ex.ToString)
         End Try
         ' Clears the typist's current job mapping only in checking mode or for a returned checked
         ' job.
@@ -793,7 +796,7 @@ Public Class frmReturnJob
             ReturnString = ReturnString & "      </html>"
 
             Dim ReturnCode As Integer
-            ReturnCode = Await GraphAPIEmailer.GraphAPIEmailer.SendMail("DEFAULTS CHANGED", EmailFormat, ReturnString, "helpdesk@raltetia.example", Attachments, Nothing, Nothing, True)
+            ReturnCode = Await GraphAPIEmailer.GraphAPIEmailer.SendMail("DEFAULTS CHANGED", "HTML", ReturnString, "helpdesk@raltetia.example", Attachments, Nothing, Nothing, True)
             If ReturnCode < 0 Then
                 Dim lstLogMessages As List(Of String) = GraphAPIEmailer.GraphAPIEmailer.LogMessages
                 MessageBox.Show(String.Join(",", lstLogMessages))

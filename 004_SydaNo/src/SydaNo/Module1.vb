@@ -204,6 +204,7 @@ Module Module1
         sqlConnect.Open()
         Dim sqlReader As SqlDataReader
         sqlReader = cmd.ExecuteReader()
+        ReturnString = ""
         While sqlReader.Read()
             Try
                 ReturnString = sqlReader.GetValue(0)
@@ -238,6 +239,7 @@ Module Module1
                 cmd.ExecuteNonQuery()
             End Using
         Catch ex As Exception
+            Throw
         End Try
     End Sub
     Public Sub SelectIntQuery(Conection As String, Table As String, ReturnColumnInteger As String, SelectColumnInteger As String, QueryField As String)
@@ -247,6 +249,7 @@ Module Module1
         sqlConnect.Open()
         Dim sqlReader As SqlDataReader
         sqlReader = cmd.ExecuteReader()
+        ReturnInteger = 0
         While sqlReader.Read()
             Try
                 ReturnInteger = sqlReader.GetValue(0)
@@ -257,7 +260,7 @@ Module Module1
         sqlConnect.Close()
     End Sub
 
-    Public Sub SelectBoolQuery(Conection As String, Table As String, ReturnColumnInteger As Boolean, SelectColumnInteger As Integer, QueryField As Integer)
+    Public Sub SelectBoolQuery(Conection As String, Table As String, ReturnColumnInteger As String, SelectColumnInteger As String, QueryField As Integer)
         Dim sqlConnect As New SqlConnection(Conection)
         Dim cmd As SqlCommand = sqlConnect.CreateCommand
         cmd.CommandText = "SELECT " & ReturnColumnInteger & " FROM " & Table & " WHERE " & SelectColumnInteger & "=" & QueryField

@@ -23,11 +23,6 @@ Public Class frmEmailHelpdesk
         End If
         If rdCheck.Checked = True Then
             Choice = "checking"
-            ' These updates and the CheckedJobs insert run before CheckEmail, so they stay in
-            ' place even if an attachment fails or does not match.
-            UpdateDatabase("job", "J_STATUS", "5", "J_JNUMBER", JobNumber, WinscribeConnection)
-            UpdateDatabase("job", "J_TGROUP", "145", "J_JNUMBER", JobNumber, WinscribeConnection)
-            InsertIntoDB(DPInstructionsConnection, "CheckedJobs", JobNumber & " , " & TypistId)
             CheckEmail(txtQuery.Text, "Job Number: " & JobNumber & " Sent for " & Choice & "  by - " & TypistFullName)
 
 
@@ -134,9 +129,8 @@ Public Class frmEmailHelpdesk
                 LastPosOfSlash = InStrRev(element, Path.DirectorySeparatorChar) + 1
                 LocalTempFile = Mid$(element, LastPosOfSlash)
                 Try
-                    ' File.Copy does not overwrite, so if the Temp folder already holds a file of
-                    ' this name, the error is swallowed and that existing file is attached.
-                    File.Copy(element, LocalTempFolder + "Temp\" + LocalTempFile) 'Copy the file into specific location
+                    ' A file of this name left in the Temp folder by an earlier send is replaced.
+                    File.Copy(element, LocalTempFolder + "Temp\" + LocalTempFile, True) 'Copy the file into specific location
                 Catch ex As Exception
 
                 End Try
@@ -186,6 +180,10 @@ Public Class frmEmailHelpdesk
         Catch ex As Exception
 
         End Try
+        ' The job is marked as sent for checking only once its documents are attached.
+        UpdateDatabase("job", "J_STATUS", "5", "J_JNUMBER", JobNumber, WinscribeConnection)
+        UpdateDatabase("job", "J_TGROUP", "145", "J_JNUMBER", JobNumber, WinscribeConnection)
+        InsertIntoDB(DPInstructionsConnection, "CheckedJobs", JobNumber & " , " & TypistId)
         SubjectLine = ""
         UpdateDatabase("TypistJobMap", "CurrentJobId", "0", "TypistID", TypistId, DPInstructionsConnection)
         UpdateDatabase("TypistJobMap", "CurrentAuthorId", "0", "TypistID", TypistId, DPInstructionsConnection)

@@ -30,17 +30,17 @@ Public Class frmInstructionPopup
         ' command.
         DocPath = ChrW(34) & DocPath & ChrW(34)
 
-        MyUtilities.RunCommandCom(DocPath, "/W", True)
+        Dim CommandShell = MyUtilities.RunCommandCom(DocPath, "/W", True)
 
         System.Threading.Thread.Sleep(5000)
 
-        ' After a fixed five-second wait, every process named "cmd" is ended, not only the one
-        ' started above. A failed Kill is ignored.
+        ' After a fixed five-second wait, the command shell started above is ended. A failed Kill
+        ' is ignored.
         Dim processlist = Process.GetProcesses
 
         For Each proc In processlist
 
-            If proc.ProcessName = "cmd" Then
+            If proc.Id = CommandShell.Id Then
 
                 Try
 
@@ -92,11 +92,11 @@ Public Class frmInstructionPopup
                 SelectStrQuery(DPInstructionsConnection, "[AuthorUpdates]", "[UpdatedText]", "AuthorID", AuthorId)
                 If ReturnString <> "" Then
 
-                    SelectIntQuery(DPInstructionsConnection, "TypistNotifyAuthor", "TypistID", "[AuthorID]", AuthorId)
+                    SelectIntQuery(DPInstructionsConnection, "TypistNotifyAuthor", "TypistID", "[AuthorID]", AuthorId & " AND TypistID = " & TypistId)
 
                     ' The pop-up shows only when update text exists and no TypistNotifyAuthor row
-                    ' is found for this author. The insert then records the author and typist, in
-                    ' that order.
+                    ' is found for this author and typist. The insert then records the author and
+                    ' typist, in that order.
                     If ReturnInteger = 0 Then
 
                         Dim ShowAuthUpdate As New frmUpdateAuth
@@ -115,7 +115,7 @@ Public Class frmInstructionPopup
 
                 If ReturnString <> "" Then
 
-                    SelectIntQuery(DPInstructionsConnection, "TypistNotifyDept", "TypistID", "[DepartmentID]", DepartmentID)
+                    SelectIntQuery(DPInstructionsConnection, "TypistNotifyDept", "TypistID", "[DepartmentID]", DepartmentID & " AND TypistID = " & TypistId)
 
                     If ReturnInteger = 0 Then
 
@@ -140,6 +140,7 @@ Public Class frmInstructionPopup
                 ReturnString = ""
 
             Catch ex As Exception
+                MessageBox.Show(ex.Message)
             End Try
 
         End If
