@@ -19,6 +19,12 @@ Public Class DeskTests
         Return OpenForm(Of RalteTia_Plus.frmReturnJob)()
     End Function
 
+    Private Function OpenHelpdesk() As frmEmailHelpdesk
+        Dim main = StartDesk()
+        Answering(Sub() main.btnEmailHD.PerformClick())
+        Return OpenForm(Of frmEmailHelpdesk)()
+    End Function
+
     <Fact>
     Public Sub StartLoadsTheTypistsCurrentJob()
         ' Another typist has already seen both updates; this typist still gets them.
@@ -145,9 +151,7 @@ Public Class DeskTests
 
     <Fact>
     Public Sub CheckingSendsTheJobToTheHelpdesk()
-        StartDesk()
-        Answering(Sub() Program.Forms.frmDictationJob.btnEmailHD.PerformClick())
-        Dim helpdesk = OpenForm(Of frmEmailHelpdesk)()
+        Dim helpdesk = OpenHelpdesk()
         Answering(Sub() helpdesk.btnSend.PerformClick())
         Assert.Contains(Messages, Function(m) m.Contains("Please choose Query or Checking"))
         helpdesk.rdCheck.Checked = True
@@ -166,9 +170,7 @@ Public Class DeskTests
 
     <Fact>
     Public Sub CheckingWithAnotherJobsDocumentMarksNothing()
-        StartDesk()
-        Answering(Sub() Program.Forms.frmDictationJob.btnEmailHD.PerformClick())
-        Dim helpdesk = OpenForm(Of frmEmailHelpdesk)()
+        Dim helpdesk = OpenHelpdesk()
         helpdesk.rdCheck.Checked = True
         File.WriteAllText(Root & "4026332_other.docx", "doc")
         helpdesk.lstFiles.Items.Add(Root & "4026332_other.docx")
@@ -180,9 +182,7 @@ Public Class DeskTests
 
     <Fact>
     Public Sub AQueryReachesTheHelpdesk()
-        StartDesk()
-        Answering(Sub() Program.Forms.frmDictationJob.btnEmailHD.PerformClick())
-        Dim helpdesk = OpenForm(Of frmEmailHelpdesk)()
+        Dim helpdesk = OpenHelpdesk()
         helpdesk.rdQuery.Checked = True
         helpdesk.txtQuery.Text = "Unclear name at 2:10"
         Answering(Sub() helpdesk.btnSend.PerformClick())
