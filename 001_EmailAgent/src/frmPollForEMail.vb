@@ -6,7 +6,7 @@ Partial Public Class frmPollForEMail
     ' Set your email folder and text file path here
     Public Async Sub CheckForNewEmail()
         Dim OutlookInbox, OutlookEmailFolder As Microsoft.Office.Interop.Outlook.MAPIFolder
-        Dim OutlooSharedMailbox As Microsoft.Office.Interop.Outlook.Recipient
+        Dim OutlookSharedMailbox As Microsoft.Office.Interop.Outlook.Recipient
         Dim OutlookApp As Microsoft.Office.Interop.Outlook.Application
         Dim EmailFolderName As String = "Winscribe Pool"
         Dim SharedMailboxName As String = "5550100000"
@@ -22,7 +22,7 @@ Partial Public Class frmPollForEMail
             OutlookEmailFolder = OutlookInbox.Folders(EmailFolderName)
 
             ' Get the Email folder
-            OutlooSharedMailbox = OutlookApp.GetNamespace("MAPI").CreateRecipient(SharedMailboxName)
+            OutlookSharedMailbox = OutlookApp.GetNamespace("MAPI").CreateRecipient(SharedMailboxName)
 
 
             ' Check all email folders and process new emails
@@ -94,7 +94,7 @@ StopAgent:
     ''' </summary>
 
     Public Async Function SendClientReturnEmail(ToAdd As Generic.List(Of String), CCAdd As Generic.List(Of String), Subject As String, body As String, AttachmentList As Generic.List(Of String)) As Task
-        Dim newmail As Microsoft.Office.Interop.Outlook.Application
+        Dim OutlookApp As Microsoft.Office.Interop.Outlook.Application
         Dim v As Integer
         ' Each To address gets its own message with the same CC, body and attachments.
         For v = 0 To ToAdd.Count - 1
@@ -102,8 +102,8 @@ StopAgent:
             Dim rc_to As Microsoft.Office.Interop.Outlook.Recipients
             Dim msg As MailItem
             Me.Text = "Creating new email"
-            newmail = CreateObject("Outlook.application")
-            msg = newmail.CreateItem(OlItemType.olMailItem)
+            OutlookApp = CreateObject("Outlook.application")
+            msg = OutlookApp.CreateItem(OlItemType.olMailItem)
             Me.Text = "Email created : attach recipiants"
             rc_to = msg.Recipients()
             recip = rc_to.Add(ToAdd(v))
@@ -113,10 +113,10 @@ StopAgent:
             msg.Subject = Subject
             Me.Text = "attachments"
             For n = 0 To AttachmentList.Count - 1
-                Dim img As String
-                img = AttachmentList.Item(n)
+                Dim attachmentPath As String
+                attachmentPath = AttachmentList.Item(n)
                 ' Add the attachment
-                msg.Attachments.Add(img, , , "EmailAttachment")
+                msg.Attachments.Add(attachmentPath, , , "EmailAttachment")
             Next n
             msg.BodyFormat = OlBodyFormat.olFormatHTML
             msg.Importance = OlImportance.olImportanceHigh
