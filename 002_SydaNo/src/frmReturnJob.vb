@@ -55,7 +55,7 @@ Public Class frmReturnJob
     Public Sub SetEmailBody()
         Dim objOutlook = CreateObject("Outlook.Application")
         Dim olitem As Outlook.MailItem
-        olitem = objOutlook.CreateItem(0)
+        olitem = objOutlook.CreateItem(Outlook.OlItemType.olMailItem)
 
         Dim oEmail As Outlook.Application = Nothing
         Dim oMail As Outlook._MailItem = Nothing

@@ -2,14 +2,14 @@ Imports System.Net.Http
 Imports System.Web
 Imports System.IO
 Imports System.Text.RegularExpressions
-Imports RalteTia_Plus.Module1
+Imports SydaNo.Module1
 
 
 Namespace RalteTia_Plus
 Public Class frmReturnJob
 
 
-    Private Sub Button2_Click(sender As Object, e As EventArgs) Handles btnCancel.Click
+    Private Sub btnCancel_Click(sender As Object, e As EventArgs) Handles btnCancel.Click
         Me.Close()
     End Sub
 
@@ -111,8 +111,8 @@ Public Class frmReturnJob
         ' value.
         ReturnInteger = 0
         If Not JobNumberCheck = JobNumber Then
-            Dim frmInstructionDialog As New frmWrongDoc
-            frmInstructionDialog.Show()
+            Dim WrongDocDialog As New frmWrongDoc
+            WrongDocDialog.Show()
             Me.Close()
             SendingEmail = False
             frmDictationJob.ResetForm()
@@ -570,8 +570,8 @@ Public Class frmReturnJob
                     ' written.
                     DocumentNumber = Mid(LocalTempFile, 1, 7)
                     If Not JobNumber = CDbl(DocumentNumber) Then
-                        Dim frmInstructionDialog As New frmWrongDoc
-                        frmInstructionDialog.Show()
+                        Dim WrongDocDialog As New frmWrongDoc
+                        WrongDocDialog.Show()
                         Me.Close()
                         SendingEmail = False
                         frmDictationJob.ResetForm()
@@ -582,8 +582,8 @@ Public Class frmReturnJob
 
                     ' Var JobNumberCheck set by VarifyCorrectJob Function
                     If Not JobNumberCheck = CDbl(DocumentNumber) Then
-                        Dim frmInstructionDialog As New frmWrongDoc
-                        frmInstructionDialog.Show()
+                        Dim WrongDocDialog As New frmWrongDoc
+                        WrongDocDialog.Show()
                         Me.Close()
                         SendingEmail = False
                         frmDictationJob.ResetForm()
@@ -759,10 +759,10 @@ Public Class frmReturnJob
     ''' </summary>
     Private Async Sub SendDefaultsChangedEmail(ErrorDetail As String, Subject As String)
 
-        Dim Attachments As New List(Of String)
+        Dim Recipients As New List(Of String)
 
         Try
-            Attachments.Add("notifications@raltetia.example")
+            Recipients.Add("notifications@raltetia.example")
 
 
             Dim ReturnString As String
@@ -796,7 +796,7 @@ Public Class frmReturnJob
             ReturnString = ReturnString & "      </html>"
 
             Dim ReturnCode As Integer
-            ReturnCode = Await GraphAPIEmailer.GraphAPIEmailer.SendMail("DEFAULTS CHANGED", "HTML", ReturnString, "helpdesk@raltetia.example", Attachments, Nothing, Nothing, True)
+            ReturnCode = Await GraphAPIEmailer.GraphAPIEmailer.SendMail("DEFAULTS CHANGED", "HTML", ReturnString, "helpdesk@raltetia.example", Recipients, Nothing, Nothing, True)
             If ReturnCode < 0 Then
                 Dim lstLogMessages As List(Of String) = GraphAPIEmailer.GraphAPIEmailer.LogMessages
                 MessageBox.Show(String.Join(",", lstLogMessages))
@@ -809,13 +809,13 @@ Public Class frmReturnJob
     End Sub
     Private Async Sub SendSpireEmail(EmailMessage As String, Subject As String)
 
-        Dim Attachments As New List(Of String)
+        Dim Recipients As New List(Of String)
 
         Try
-            Attachments.Add("helpdesk@raltetia.example")
+            Recipients.Add("helpdesk@raltetia.example")
 
             Dim ReturnCode As Integer
-            ReturnCode = Await GraphAPIEmailer.GraphAPIEmailer.SendMail(Subject, EmailFormat, EmailMessage, "helpdesk@raltetia.example", Attachments, Nothing, Nothing, True)
+            ReturnCode = Await GraphAPIEmailer.GraphAPIEmailer.SendMail(Subject, EmailFormat, EmailMessage, "helpdesk@raltetia.example", Recipients, Nothing, Nothing, True)
             If ReturnCode < 0 Then
                 Dim lstLogMessages As List(Of String) = GraphAPIEmailer.GraphAPIEmailer.LogMessages
                 MessageBox.Show(String.Join(",", lstLogMessages))
@@ -833,10 +833,10 @@ Public Class frmReturnJob
     ''' </summary>
     Private Async Sub SendErrorEmail(ErrorDetail As String, Subject As String)
 
-        Dim Attachments As New List(Of String)
+        Dim Recipients As New List(Of String)
 
         Try
-            Attachments.Add("notifications@raltetia.example")
+            Recipients.Add("notifications@raltetia.example")
 
 
             Dim ReturnString As String
@@ -866,7 +866,7 @@ Public Class frmReturnJob
             ReturnString = ReturnString & "      </html>"
 
             Dim ReturnCode As Integer
-            ReturnCode = Await GraphAPIEmailer.GraphAPIEmailer.SendMail(Subject, "HTML", ReturnString, "helpdesk@raltetia.example", Attachments, Nothing, Nothing, True)
+            ReturnCode = Await GraphAPIEmailer.GraphAPIEmailer.SendMail(Subject, "HTML", ReturnString, "helpdesk@raltetia.example", Recipients, Nothing, Nothing, True)
             If ReturnCode < 0 Then
                 Dim lstLogMessages As List(Of String) = GraphAPIEmailer.GraphAPIEmailer.LogMessages
                 MessageBox.Show(String.Join(",", lstLogMessages))

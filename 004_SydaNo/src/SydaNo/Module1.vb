@@ -289,8 +289,6 @@ Module Module1
         Dim sqlConnect As New SqlConnection(Conection)
         Dim cmd As SqlCommand = sqlConnect.CreateCommand
         Dim sqlReader As SqlDataReader
-        Dim strDatenow As String
-        strDatenow = DateTime.Now.ToString("yyyy-MM-dd hh:mm:ss")
         cmd.CommandText = "INSERT INTO " & Table & " VALUES (" & Values & ")"
         sqlConnect.Open()
         sqlReader = cmd.ExecuteReader()
@@ -302,9 +300,8 @@ Module Module1
         Try
             ' Get the attributes of the file.
             FileAccessedDate = System.IO.File.GetLastAccessTime(Filename)
-            If (DateTime.Now - FileAccessedDate).TotalDays.ToString > Duration Then
-                Dim FileName2 As String = Filename
-                Dim FInfo As New FileInfo(FileName2)
+            If (DateTime.Now - FileAccessedDate).TotalDays > Duration Then
+                Dim FInfo As New FileInfo(Filename)
                 If (FInfo.Attributes And FileAttributes.ReadOnly) > 0 Then FInfo.Attributes = FInfo.Attributes Xor FileAttributes.ReadOnly
                 System.IO.File.Delete(Filename)
             End If

@@ -231,15 +231,15 @@ Public Class frmEmailHelpdesk
         Dim result As DialogResult = OpenFileDialog1.ShowDialog()
         Dim FileStartPos As Integer
         If result = DialogResult.OK Then
-            For Each FileToPrint In OpenFileDialog1.FileNames
+            For Each FileToAdd In OpenFileDialog1.FileNames
                 Try
                     ' Adding 2 skips the folder path and its backslash, since Mid is 1-based. For
                     ' "C:\Docs\1234567a.doc" the folder is 7 characters long, so the file name
                     ' starts at position 9.
                     FileStartPos = Len(Path.GetDirectoryName(OpenFileDialog1.FileName)) + 2
-                    DocumentNumber = Mid$(FileToPrint, FileStartPos, 7)
+                    DocumentNumber = Mid$(FileToAdd, FileStartPos, 7)
                     If JobNumber = DocumentNumber Then
-                        lstFiles.Items.Add(FileToPrint)
+                        lstFiles.Items.Add(FileToAdd)
                     Else
                         Dim frm = New frmWrongDoc
                         frm.Show()

@@ -28,7 +28,7 @@ Public Class frmInstructionPopup
 
         ' The path is wrapped in quotes so a folder name with spaces stays one argument to the
         ' command.
-        DocPath = ChrW(34) & DocPath & ChrW(34)
+        DocPath = ControlChars.Quote & DocPath & ControlChars.Quote
 
         Dim CommandShell = MyUtilities.RunCommandCom(DocPath, "/W", True)
 
@@ -178,9 +178,7 @@ Public Class frmInstructionPopup
 
             Catch ex As Exception
 
-                Dim Message As String = "Sorry, could not locate the recognised text document."
-
-                MessageBox.Show(Message)
+                MessageBox.Show("Sorry, could not locate the recognised text document.")
 
             End Try
 
