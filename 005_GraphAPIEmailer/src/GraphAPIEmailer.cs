@@ -186,32 +186,18 @@ namespace GraphAPIEmailer
         {
             // Every attachment is labelled application/pdf, whatever the file's real type. Only
             // the bytes and the file name come from the file itself.
-            var properties = new
-            {
-                odataQualified = "#microsoft.graph.fileAttachment",
-                odataMediaContentType = "application/pdf",
-                base64Content = "",
-                name = "",
-            };
-
             foreach (var attachment in attachmentList)
             {
                 try
                 {
-                    var item = new
-                    {
-                        properties.odataQualified,
-                        properties.odataMediaContentType,
-                        contentBytes = File.ReadAllBytes(attachment),
-                        properties.name,
-                    };
+                    var contentBytes = File.ReadAllBytes(attachment);
 
                     var newAttachment = new FileAttachment()
                     {
-                        OdataType = item.odataQualified,
-                        ContentType = item.odataMediaContentType,
-                        ContentBytes = item.contentBytes,
-                        Size = item.contentBytes.Length,
+                        OdataType = "#microsoft.graph.fileAttachment",
+                        ContentType = "application/pdf",
+                        ContentBytes = contentBytes,
+                        Size = contentBytes.Length,
                         Name = Path.GetFileName(attachment),
                     };
 
@@ -370,16 +356,14 @@ namespace GraphAPIEmailer
             // Matches the first address-like token only, with a top-level domain of at least 2
             // letters.
             var match = System.Text.RegularExpressions.Regex.Match(input, pattern);
-            var email = match.Success ? match.Value : "";
-            return email;
+            return match.Success ? match.Value : "";
         }
         
         private static string ExtractDisplayName(string input)
         {
             // The name is whatever remains after removing the first matched address and trimming.
             // A null input gives an empty name.
-            var extr = input?.Trim()?.Replace(ExtractEmail(input ?? ""), "")?.Trim() ?? "";
-            return extr;
+            return input?.Trim()?.Replace(ExtractEmail(input ?? ""), "")?.Trim() ?? "";
         }
     }    
 
