@@ -16,7 +16,7 @@ public class SendMailTests
     {
         var attachment = Path.GetTempFileName();
         File.WriteAllText(attachment, "report");
-        var subject = "G1 " + Guid.NewGuid();
+        var subject = "006 SendMail " + Guid.NewGuid();
         Assert.Equal(0, await Emailer.SendMail(subject, "HTML", "<p>x</p>", "helpdesk@raltetia.example", To("a@client.example"), To("b@client.example"), To(attachment)));
         var mail = Directory.GetFiles(Environment.GetEnvironmentVariable("MAIL_OUT"), "*-graph.json").Select(File.ReadAllText).Single(m => m.Contains(subject));
         Assert.Contains("\"contentBytes\":\"cmVwb3J0\"", mail);
