@@ -232,15 +232,11 @@ Module Module1
         Dim cmd As New SqlCommand(sqlStr)
         cmd.CommandType = CommandType.Text
         cmd.Parameters.Add("@JobReturnDate ", SqlDbType.DateTime).Value = JobReturnDate
-        Try
-            Using Con As New SqlConnection(WinscribeConnection)
-                Con.Open()
-                cmd.Connection = Con
-                cmd.ExecuteNonQuery()
-            End Using
-        Catch ex As Exception
-            Throw
-        End Try
+        Using Con As New SqlConnection(WinscribeConnection)
+            Con.Open()
+            cmd.Connection = Con
+            cmd.ExecuteNonQuery()
+        End Using
     End Sub
     Public Sub SelectIntQuery(Conection As String, Table As String, ReturnColumnInteger As String, SelectColumnInteger As String, QueryField As String)
         Dim sqlConnect As New SqlConnection(Conection)

@@ -36,23 +36,13 @@ Public Class frmInstructionPopup
 
         ' After a fixed five-second wait, the command shell started above is ended. A failed Kill
         ' is ignored.
-        Dim processlist = Process.GetProcesses
+        Try
 
-        For Each proc In processlist
+            CommandShell.Kill()
 
-            If proc.Id = CommandShell.Id Then
+        Catch ex As Exception
 
-                Try
-
-                    proc.Kill()
-
-                Catch ex As Exception
-
-                End Try
-
-            End If
-
-        Next
+        End Try
     End Sub
 
     Private Sub frmInstructionPopup_Load(sender As Object, e As EventArgs) Handles MyBase.Load
